@@ -71,7 +71,7 @@ Friend Class CGUIOfflineParametersWarningData
     ''' The getters return the cached texts, so call this again after a language change to fetch
     ''' new ones.
     ''' </summary>
-    Public Sub UpdateLanguage()
+    Public Sub UpdateLanguage() Implements IGUIOfflineParametersWarningData.UpdateLanguage
         m_dictionaryTexts = m_GuiDataServer.GetDictionaryTexts(String.Empty, TextKeys)
     End Sub
 
