@@ -1,0 +1,60 @@
+Option Explicit On
+Option Strict On
+Imports MIDETRA.DTM.GUI.Interface.Remoting
+Imports MIDETRA.DTM.GUI.Pattern.Mediator
+
+Namespace ActionArea
+
+    ''' <summary>
+    ''' SetActionAreaData (data server, online flag, eActionArea table) and
+    ''' SetSelectedActionButton (the button clicked).
+    ''' </summary>
+    Public Class CActionAreaEventData
+        Inherits CGUIEventData
+
+        Private m_GUIDataServer As IGUIDataServer = Nothing
+        Private m_IsOnline As Boolean
+        Private m_ConfigurationEntries As Hashtable = Nothing
+        Private m_Button As ActionAreaButton = Nothing
+
+        Public Sub New(ByVal aEventId As Integer, ByVal aGUIDataServer As IGUIDataServer, ByVal aIsOnline As Boolean)
+            MyBase.New(aEventId)
+            m_GUIDataServer = aGUIDataServer
+            m_IsOnline = aIsOnline
+        End Sub
+
+        Public Sub New(ByVal aEventId As Integer, ByVal aButton As ActionAreaButton)
+            MyBase.New(aEventId)
+            m_Button = aButton
+        End Sub
+
+        Public ReadOnly Property GUIDataServer() As IGUIDataServer
+            Get
+                Return m_GUIDataServer
+            End Get
+        End Property
+
+        Public ReadOnly Property IsOnline() As Boolean
+            Get
+                Return m_IsOnline
+            End Get
+        End Property
+
+        Public Property ConfigurationEntries() As Hashtable
+            Get
+                Return m_ConfigurationEntries
+            End Get
+            Set(ByVal Value As Hashtable)
+                m_ConfigurationEntries = Value
+            End Set
+        End Property
+
+        Public ReadOnly Property Button() As ActionAreaButton
+            Get
+                Return m_Button
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

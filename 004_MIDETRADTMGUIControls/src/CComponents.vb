@@ -1,0 +1,21 @@
+Option Explicit On
+Option Strict On
+Imports MIDETRA.DTM.Model.DataBinding
+
+''' <summary>
+''' The images the GUI shows for the sources of parameter values, one per ParameterSource.
+''' </summary>
+Public Class CComponents
+
+    Private m_SourceImages As New Dictionary(Of ParameterSource, Image)()
+
+    ''' <summary>
+    ''' Puts aImage in place of the image of aSource. False when there is no image.
+    ''' </summary>
+    Public Function ReplaceSourceImage(ByVal aSource As ParameterSource, ByVal aImage As Image) As Boolean
+        If aImage Is Nothing Then Return False
+        m_SourceImages(aSource) = aImage
+        Return True
+    End Function
+
+End Class
