@@ -51,9 +51,9 @@ namespace NE107Controls
         private ToolTip m_toolTip;
         private ToolTip m_SILToolTip;
 
-        private string[] SILImages = { "", "Resources\\SIL_SafeOperation.png", "Resources\\SIL_SafeConfiguration.png" };
-        private string[] SILLabelTextKeys = { "", "$SIL_MODE_SAFEOPERATION_KEY", "$SIL_MODE_SAFECONFIGURATION_KEY" };
-        private string[] SILTooltipTextKeys = { "", "$SIL_SAFEOPERATION_TOOLTIP_KEY", "$SIL_MODE_SAFECONFIGURATION_TOOLTIP_KEY" };
+        private string[] SILImages = { "", "Resources\\SIL_SafeOperation.png", "Resources\\SIL_SafeConfiguration.png", "" };
+        private string[] SILLabelTextKeys = { "", "$SIL_MODE_SAFEOPERATION_KEY", "$SIL_MODE_SAFECONFIGURATION_KEY", "" };
+        private string[] SILTooltipTextKeys = { "", "$SIL_SAFEOPERATION_TOOLTIP_KEY", "$SIL_MODE_SAFECONFIGURATION_TOOLTIP_KEY", "" };
         #endregion
 
         public NE107IdentAreaControl()

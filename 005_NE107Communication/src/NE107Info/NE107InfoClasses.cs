@@ -1230,6 +1230,7 @@ namespace NE107Info
             SIL_Off = 0,
             SIL_SafeOperation = 1,
             SIL_SafeConfiguration = 2,
+            UnSupported = 3,
         };
 
 		public bool HasSILCapability { get; set; }
