@@ -5,6 +5,8 @@ Namespace GUI.Interface
     ''' </summary>
     Public Enum ApplicationStatusStates
         None = 0
+        ' communication set or device connected
+        Online = 1
     End Enum
 
     ''' <summary>
