@@ -51,7 +51,7 @@ namespace NE107Controls
         private ToolTip m_toolTip;
         private ToolTip m_SILToolTip;
 
-        private string[] SILImages = { "", "Resources\\SIL_SafeOperation.png", "Resources\\SIL_SafeConfiguration.png", "" };
+        private string[] SILImages = { "", "Resources/SIL_SafeOperation.png", "Resources/SIL_SafeConfiguration.png", "" };
         private string[] SILLabelTextKeys = { "", "$SIL_MODE_SAFEOPERATION_KEY", "$SIL_MODE_SAFECONFIGURATION_KEY", "" };
         private string[] SILTooltipTextKeys = { "", "$SIL_SAFEOPERATION_TOOLTIP_KEY", "$SIL_MODE_SAFECONFIGURATION_TOOLTIP_KEY", "" };
         #endregion
@@ -87,10 +87,10 @@ namespace NE107Controls
             m_detailsLabel.ForeColor = standardForeColor;
 
             // Get the image for the background of the ident area from the resource file
-            string backgroundStr = System.IO.Path.Combine(m_appPath, "Resources\\NE107_Background.png" );
+            string backgroundStr = System.IO.Path.Combine(m_appPath, "Resources/NE107_Background.png" );
             m_borderPictureBox.Image = Image.FromFile(backgroundStr);
             // Get the dropdown icon
-            string selectStr = System.IO.Path.Combine(m_appPath, "Resources\\NE107_Select.png" );
+            string selectStr = System.IO.Path.Combine(m_appPath, "Resources/NE107_Select.png" );
             // The dropdown image is also placed in the SIL icon as a placeholder. The icon stays
             // hidden until UpdateSILStatus sets the real mode image.
             m_selectPictureBox.Image = Image.FromFile(selectStr);
@@ -308,7 +308,7 @@ namespace NE107Controls
                     Constants.TEXTREF_IDENT_BLOCKUPDATE);
                 m_measurementValueLabel.Text = "";
                 m_statusIcon.Image = Image.FromFile(System.IO.Path.Combine(
-																m_appPath, "Resources\\NE107_Inactive.png" ));
+																m_appPath, "Resources/NE107_Inactive.png" ));
                 // While cyclic reads are blocked the panel counts as offline. Clicks on the icon
                 // and the border then do nothing, and the no-connection tooltip is shown.
                 offline = true;
@@ -455,7 +455,7 @@ namespace NE107Controls
                 if (deviceOK)
                 {
                     m_statusIcon.Image = Image.FromFile(System.IO.Path.Combine(
-                                                                m_appPath, "Resources\\NE107_OK.bmp"));
+                                                                m_appPath, "Resources/NE107_OK.bmp"));
                     m_statusIcon.Visible = true;
                     m_borderPictureBox.Visible = true;
                     m_stateLabel.Text = Translator.Translate(m_translator , Constants.TEXTREF_IDENT_DEVICEOK);
@@ -481,13 +481,13 @@ namespace NE107Controls
                 if (a_statusState == StatusState.FAILED)
                 {
                     m_statusIcon.Image = Image.FromFile(System.IO.Path.Combine(
-                                                                m_appPath, "Resources\\NE107_Inactive.png"));
+                                                                m_appPath, "Resources/NE107_Inactive.png"));
 
                 }
                 if (a_statusState == StatusState.OFFLINE)
                 {
                     m_statusIcon.Image = Image.FromFile(System.IO.Path.Combine(
-                                                                m_appPath, "Resources\\NE107_Inactive.png"));
+                                                                m_appPath, "Resources/NE107_Inactive.png"));
                 }
                 m_borderPictureBox.Visible = true;
                 m_categoryLabel.Visible = false;
