@@ -1,7 +1,6 @@
 Option Explicit On
 Option Strict On
 Imports System.ComponentModel
-Imports MIDETRA.DTM.GUI.Interface
 Imports MIDETRA.DTM.GUI.Interface.Remoting
 Imports MIDETRA.DTM.GUI.Pattern.Mediator
 
