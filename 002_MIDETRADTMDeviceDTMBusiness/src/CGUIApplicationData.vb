@@ -8,7 +8,14 @@ Imports MIDETRA.DTM.GUI.Interface.Remoting
 ''' </summary>
 <ComVisible(False)> _
 Friend Class CGUIApplicationData
+    Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIApplicationArea
+
+    Public Overrides ReadOnly Property DispatchInterface() As Object
+        Get
+            Return Me
+        End Get
+    End Property
 
 #Region "Class Variables"
     '---------------------------------------------------------------------------

@@ -8,7 +8,14 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 <ComVisible(False)> _
 Friend Class CGUIIdentificationData
+    Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIIdentificationData
+
+    Public Overrides ReadOnly Property DispatchInterface() As Object
+        Get
+            Return Me
+        End Get
+    End Property
 
     Private m_strLinesText() As String = Nothing
 

@@ -9,7 +9,14 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 <ComVisible(False)> _
 Friend Class CGUIOfflineParametersWarningData
+    Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIOfflineParametersWarningData
+
+    Public Overrides ReadOnly Property DispatchInterface() As Object
+        Get
+            Return Me
+        End Get
+    End Property
 
     Private m_CloseButtonImagePath As String = String.Empty
     Private m_ShowOfflineParametersWarningArea As Boolean = True
@@ -210,7 +217,7 @@ Friend Class CGUIOfflineParametersWarningData
     End Property
 
     Public Function GetVisibility() As Boolean Implements IGUIOfflineParametersWarningData.GetVisibility
-        Dim isVisible As Boolean = True
+        Dim isVisible As Boolean = ShowOfflineParametersWarningArea
 
         ' With the area enabled, the banner shows only while the data state is none, not read
         ' or loading and it has not been dismissed. Any other data state hides it.
