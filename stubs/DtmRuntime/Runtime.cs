@@ -1,0 +1,131 @@
+// Stands in for the DTM runtime (the host): it holds a small device data model, its field
+// device and the GUI configuration, makes the GUI data servers (CGUIDataServer) and registers
+// them on the in-process channel.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Linq;
+using MIDETRA.DTM.DeviceDTM.Business;
+using MIDETRA.DTM.GUI.Interface.Remoting;
+using MIDETRA.DTM.Remoting;
+
+namespace DtmRuntime
+{
+    public class Runtime
+    {
+        public const string ParameterizeFunction = "Parameterize";
+
+        private readonly Dictionary<string, DtmGroup> m_FunctionRoots = new Dictionary<string, DtmGroup>();
+
+        /// <summary>
+        /// tables: a Hashtable per table name (e.g. "eIdent"); dictionary: language text per key.
+        /// </summary>
+        public Runtime(Hashtable tables, Hashtable dictionary, string applicationPath, string userDataPath)
+        {
+            Tables = tables; Dictionary = dictionary;
+            Environment = new DtmAppEnvironment(applicationPath, userDataPath);
+            Device = new FieldDevice();
+
+            // A transmitter: a read-only, a read-write and an action parameter of each kind.
+            DataSetRoot = new DtmGroup("Device", "Device", Environment) { Expanded = true };
+            var ident = DataSetRoot.Add(new DtmGroup("Identification", "Identification", Environment));
+            ident.Add(new DtmParameter("Tag", ParameterKind.ReadWrite, "TAG"));
+            ident.Add(new DtmSeparator("Manufacturing"));
+            ident.Add(new DtmParameter("SerialNumber", ParameterKind.ReadOnly, "0"));
+            var setup = DataSetRoot.Add(new DtmGroup("Setup", "Setup", Environment));
+            setup.Add(new DtmParameter("Damping", ParameterKind.ReadWrite, "1", 1) { Min = 0, Max = 32 });
+            setup.Add(new DtmParameter("PrimaryValue", ParameterKind.ReadOnly, "0"));
+            setup.Add(new DtmParameter("Reset", ParameterKind.Action, "1", 1));
+            m_FunctionRoots[ParameterizeFunction] = DataSetRoot;
+
+            Device["Tag"] = "TT-101";
+            Device["SerialNumber"] = "4711";
+            Device["Damping"] = "2";
+            Device["PrimaryValue"] = "21.5";
+
+            Mirror = new DtmMirror(Environment, Device, DataSetRoot, m_FunctionRoots, new[] { 1033, 1031 });
+        }
+
+        public Hashtable Tables { get; }
+        public Hashtable Dictionary { get; }
+        public DtmAppEnvironment Environment { get; }
+        public FieldDevice Device { get; }
+        public DtmGroup DataSetRoot { get; }
+        public DtmMirror Mirror { get; }
+        public bool IsDeviceDataSource { get; set; } = true;
+        public int DeviceState { get; set; }
+
+        public bool HasFunction(string functionId) => m_FunctionRoots.ContainsKey(functionId);
+
+        public DtmDataServer CreateDataServer(string functionId) => new DtmDataServer(this, functionId);
+
+        /// <summary>Makes the data server of a function and registers it on the channel.</summary>
+        public DtmDataServer StartDataServer(string channelId, string functionId)
+        {
+            var server = CreateDataServer(functionId);
+            CRemoteChannel.RegisterStub(channelId, server);
+            return server;
+        }
+
+        /// <summary>Saves the data set: its values become the persistent values.</summary>
+        public bool Save()
+        {
+            foreach (var parameter in DataSetRoot.Parameters(true)) parameter.PersistentValue = parameter.Value;
+            return true;
+        }
+    }
+
+    /// <summary>The runtime's data server: what only the runtime knows.</summary>
+    public class DtmDataServer : CGUIDataServer
+    {
+        private readonly Runtime m_Runtime;
+
+        internal DtmDataServer(Runtime runtime, string functionId)
+            : base(runtime.Mirror, runtime.Tables, runtime.Dictionary)
+        {
+            m_Runtime = runtime; FunctionId = functionId;
+        }
+
+        public string FunctionId { get; }
+
+        public override IGUIDataServer StartSubServer(string astrFunction) =>
+            m_Runtime.HasFunction(astrFunction) ? m_Runtime.CreateDataServer(astrFunction) : null;
+
+        public override bool OpenActiveXControlRequest(string aFunctionId, string aNodeId) =>
+            throw new NotImplementedException("Opening a function's GUI comes with the GUI control's host.");
+        public override bool CloseActiveXControlRequest(string astrInvokeId) =>
+            throw new NotImplementedException("Closing a function's GUI comes with the GUI control's host.");
+        public override bool OnTerminateGUI(bool abIsDeviceDataSource, string astrInvokeId) =>
+            throw new NotImplementedException("Ending a function's GUI comes with the GUI control's host.");
+
+        public override bool DoSaveRequest() => m_Runtime.Save();
+        public override bool IsDeviceDataSource() => m_Runtime.IsDeviceDataSource;
+        public override int DeviceState => m_Runtime.DeviceState;
+
+        public override IGUIFunctionCall GetFunctionCall(string astrFunctionCall) =>
+            m_Runtime.HasFunction(astrFunctionCall) ? new DtmFunctionCall(astrFunctionCall) : null;
+        public override IGUICommunicator Communicator => new DtmCommunicator(m_Runtime.Device);
+        public override IGUIDataState DataState => new DtmDataState(m_Runtime.DataSetRoot);
+    }
+
+    public class DtmFunctionCall : CRemoteStub, IGUIFunctionCall
+    {
+        public DtmFunctionCall(string functionId) { FunctionId = functionId; }
+        public override object DispatchInterface => this;
+        public string FunctionId { get; }
+    }
+
+    public class DtmCommunicator : CRemoteStub, IGUICommunicator
+    {
+        public DtmCommunicator(FieldDevice device) { Device = device; }
+        public override object DispatchInterface => this;
+        public FieldDevice Device { get; }
+    }
+
+    public class DtmDataState : CRemoteStub, IGUIDataState
+    {
+        public DtmDataState(DtmGroup dataSetRoot) { DataSetRoot = dataSetRoot; }
+        public override object DispatchInterface => this;
+        public DtmGroup DataSetRoot { get; }
+    }
+}
