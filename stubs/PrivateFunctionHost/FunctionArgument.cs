@@ -1,6 +1,7 @@
 // Stand-in for an argument of a DTM function: a DTM variable (its value held here), or a device
 // parameter, which can be a table parameter read at the row an index parameter of the device names.
 using System.Globalization;
+using DtmRuntime;
 using MIDETRA.DTM.PrivateFunctions;
 
 namespace PrivateFunctionHost

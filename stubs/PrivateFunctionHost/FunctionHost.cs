@@ -1,7 +1,10 @@
 // Stand-in for the DTM's private-function host: it serves one function's control, answers its read
 // requests from the field device (writing the given arguments first), updates its data when asked
 // and records the function windows the control asks to open. Answers come at once, by calling back.
+using System;
 using System.Collections.Generic;
+using System.Linq;
+using DtmRuntime;
 using MIDETRA.DTM.PrivateFunctions;
 using MIDETRA.DTM.PrivateFunctions.Controls;
 
@@ -36,28 +39,34 @@ namespace PrivateFunctionHost
 			m_control.UpdateData();
 		}
 
+		// a read fails when the device is not connected or lacks a parameter asked for
 		private void OnReadRequested(IFunctionArgument[] a_writeArgs, IFunctionArgument[] a_readArgs)
 		{
-			try
+			Dictionary<string, string> writes = new Dictionary<string, string>();
+			foreach (FunctionArgument arg in a_writeArgs ?? new IFunctionArgument[0])
 			{
-				foreach (FunctionArgument arg in a_writeArgs ?? new IFunctionArgument[0])
+				writes[arg.Parameter] = arg.Value;
+			}
+			List<FunctionArgument> reads = a_readArgs.Cast<FunctionArgument>().Where(arg => arg.Parameter != null).ToList();
+			Device.Write(writes, written =>
+			{
+				// after the write, as a table parameter's row is the value of its index parameter
+				List<string> names = reads.Select(arg => arg.DeviceParameter(Device)).ToList();
+				Device.Read(names, (read, values) =>
 				{
-					Device[arg.Parameter] = arg.Value;
-				}
-				foreach (FunctionArgument arg in a_readArgs)
-				{
-					if (arg.Parameter != null)
+					if (!written || !read || names.Any(name => !values.ContainsKey(name)))
 					{
-						arg.Value = Device[arg.DeviceParameter(Device)];
+						m_control.ReadFailed(new CommunicationItemEventArgs(new InvalidOperationException(
+							"The device gave no values for " + string.Join(", ", names))));
+						return;
 					}
-				}
-			}
-			catch (KeyNotFoundException ex)
-			{
-				m_control.ReadFailed(new CommunicationItemEventArgs(ex));
-				return;
-			}
-			m_control.ReadFinished();
+					for (int i = 0; i < reads.Count; i++)
+					{
+						reads[i].Value = values[names[i]];
+					}
+					m_control.ReadFinished();
+				});
+			});
 		}
 	}
 }

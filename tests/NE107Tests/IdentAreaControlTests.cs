@@ -4,6 +4,7 @@ using System.Reflection;
 using System.Windows.Forms;
 using NE107Communication;
 using NE107Controls;
+using DtmRuntime;
 using PrivateFunctionHost;
 using Xunit;
 using static NE107Tests.TestData;

@@ -3,6 +3,7 @@ using System.Linq;
 using MIDETRA.DTM.PrivateFunctions;
 using NE107Communication;
 using NE107Info;
+using DtmRuntime;
 using PrivateFunctionHost;
 using Xunit;
 using static NE107Tests.TestData;

@@ -1,4 +1,5 @@
 using System;
+using DtmRuntime;
 using PrivateFunctionHost;
 using Xunit;
 
