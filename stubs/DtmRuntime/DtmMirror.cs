@@ -1,8 +1,13 @@
 // Stands in for the DTM runtime's mirror (IGUIMirror): the device data model with the read,
-// write and edit requests that end in the field device.
+// write, edit, action and cyclic refresh requests that end in the field device, and the
+// runtime's answers to the GUIs (IGUIControl), which come after the request has returned,
+// on the GUI's thread, as a device's answer does.
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using MIDETRA.DTM.GUI.Interface;
 using MIDETRA.DTM.GUI.Interface.Remoting;
 using MIDETRA.DTM.Remoting;
 
@@ -10,10 +15,31 @@ namespace DtmRuntime
 {
     public class DtmMirror : CRemoteStub, IGUIMirror
     {
+        /// <summary>A GUI of a DTM function, the invoke id it communicates under and its thread.</summary>
+        private sealed class GuiLink
+        {
+            public string InvokeId;
+            public IGUIControl Gui;
+            public SynchronizationContext Thread;
+            /// <summary>An id of this GUI: its invoke id, or the invoke id and a token after a dot.</summary>
+            public bool Owns(string id) => id == InvokeId || id.StartsWith(InvokeId + ".");
+        }
+
+        /// <summary>An answer of the device not yet given to its GUI.</summary>
+        private sealed class Answer
+        {
+            public string Id;
+            public GuiLink Link;
+        }
+
         private readonly FieldDevice m_Device;
         private readonly DtmGroup m_DataSetRoot;
         private readonly IDictionary<string, DtmGroup> m_FunctionRoots;
         private readonly int[] m_LanguageIds;
+        private readonly List<GuiLink> m_Guis = new List<GuiLink>();
+        private readonly List<Answer> m_Answers = new List<Answer>();
+        /// <summary>The running cyclic refreshes by their id.</summary>
+        private readonly Dictionary<string, System.Windows.Forms.Timer> m_Cycles = new Dictionary<string, System.Windows.Forms.Timer>();
 
         public DtmMirror(IGUIAppEnvironment environment, FieldDevice device, DtmGroup dataSetRoot,
             IDictionary<string, DtmGroup> functionRoots, int[] languageIds)
@@ -23,18 +49,53 @@ namespace DtmRuntime
             CurrentLanguageId = languageIds[0];
         }
 
-        /// <summary>A read (read = true) or write ended: invoke id, read, success.</summary>
-        public event Action<string, bool, bool> CommunicationDone;
-
         public override object DispatchInterface => this;
         public IGUIAppEnvironment Environment { get; }
         public int UserLevel { get; set; }
         public int CurrentLanguageId { get; private set; }
         public int[] LanguageIds() => (int[])m_LanguageIds.Clone();
+        /// <summary>The printer: the lines printed so far.</summary>
+        public List<string> Printout { get; } = new List<string>();
+
+        /// <summary>
+        /// The DTM function that opens a GUI tells the runtime the invoke id the GUI communicates
+        /// under; call it on the GUI's thread.
+        /// </summary>
+        public void AttachGui(string invokeId, IGUIControl gui)
+        {
+            lock (m_Guis)
+                m_Guis.Add(new GuiLink { InvokeId = invokeId, Gui = gui, Thread = new WindowsFormsSynchronizationContext() });
+        }
+
+        /// <summary>A closed GUI gets no more answers.</summary>
+        public void DetachGui(IGUIControl gui)
+        {
+            lock (m_Guis) m_Guis.RemoveAll(l => l.Gui == gui);
+        }
+
+        private GuiLink[] Guis() { lock (m_Guis) return m_Guis.ToArray(); }
+
+        /// <summary>Gives the GUI that owns the id its answer once the current call has returned.</summary>
+        private void Post(string id, Action<IGUIControl> answer)
+        {
+            var link = Guis().FirstOrDefault(l => l.Owns(id));
+            if (link == null) return;
+            var pending = new Answer { Id = id, Link = link };
+            lock (m_Answers) m_Answers.Add(pending);
+            link.Thread.Post(_ =>
+            {
+                bool due;
+                lock (m_Answers) due = m_Answers.Remove(pending);
+                if (due && Guis().Contains(link)) answer(link.Gui);
+            }, null);
+        }
 
         public void SetCurrentLanguageId(int aLanguageId)
         {
-            if (m_LanguageIds.Contains(aLanguageId)) CurrentLanguageId = aLanguageId;
+            if (!m_LanguageIds.Contains(aLanguageId)) return;
+            CurrentLanguageId = aLanguageId;
+            foreach (var link in Guis())
+                link.Thread.Post(_ => link.Gui.SetGUILanguage(aLanguageId), null);
         }
 
         /// <summary>The data set's root for Nothing, else the root group of the function.</summary>
@@ -43,26 +104,42 @@ namespace DtmRuntime
 
         public IGUINavigationNode GetGroup(string aGroupId) => m_DataSetRoot.Find(aGroupId);
 
-        // This host has no printer.
-        public bool IsFunctionPrintable(string aFunctionCall) => false;
-        public bool PrintGroupParameter(string aFunctionCall, string aGroupId, bool aWithChilds) => false;
+        public bool IsFunctionPrintable(string aFunctionCall) => aFunctionCall != null && m_FunctionRoots.ContainsKey(aFunctionCall);
 
-        /// <summary>Copies the device's values into the group's parameters.</summary>
-        public bool ReadGroupParameter(string aInvokeId, string aGroupId, string aAspect, bool aWithChilds)
+        /// <summary>Prints the group's parameters with their values.</summary>
+        public bool PrintGroupParameter(string aFunctionCall, string aGroupId, bool aWithChilds)
         {
             var group = m_DataSetRoot.Find(aGroupId);
-            if (group == null) return false;
-            var parameters = group.Parameters(aWithChilds).Where(p => p.IsReadable).ToList();
-            m_Device.Read(parameters.Select(p => p.Name), (success, values) =>
+            if (!IsFunctionPrintable(aFunctionCall) || group == null) return false;
+            Printout.Add(group.Text);
+            Printout.AddRange(group.Parameters(aWithChilds).Where(p => p.IsReadable).Select(p => p.Name + " = " + p.Value));
+            return true;
+        }
+
+        /// <summary>Copies the device's values into the parameters; false when the device does not answer.</summary>
+        private bool Read(IEnumerable<DtmParameter> parameters)
+        {
+            var read = parameters.Where(p => p.IsReadable).ToList();
+            var done = false;
+            m_Device.Read(read.Select(p => p.Name), (success, values) =>
             {
                 if (success)
-                    foreach (var parameter in parameters.Where(p => values.ContainsKey(p.Name)))
+                    foreach (var parameter in read.Where(p => values.ContainsKey(p.Name)))
                     {
                         parameter.Value = values[parameter.Name];
                         parameter.Modified = false;
                     }
-                CommunicationDone?.Invoke(aInvokeId, true, success);
+                done = success;
             });
+            return done;
+        }
+
+        public bool ReadGroupParameter(string aInvokeId, string aGroupId, string aAspect, bool aWithChilds)
+        {
+            var group = m_DataSetRoot.Find(aGroupId);
+            if (group == null) return false;
+            var success = Read(group.Parameters(aWithChilds));
+            Post(aInvokeId, gui => gui.SetGUIDoneReadNodeParameter(aInvokeId, success));
             return true;
         }
 
@@ -75,16 +152,64 @@ namespace DtmRuntime
             m_Device.Write(parameters.ToDictionary(p => p.Name, p => p.Value), success =>
             {
                 if (success) parameters.ForEach(p => p.Modified = false);
-                CommunicationDone?.Invoke(aInvokeId, false, success);
+                Post(aInvokeId, gui => gui.SetGUIDoneWriteNodeParameter(aInvokeId, success));
             });
             return true;
         }
 
-        public bool CyclicRefreshGroupParameter(int nMilliseconds, string aCyclicRefreshId, string aGroupId, string aAspect, bool aReadChilds) =>
-            throw new NotImplementedException("Cyclic refresh comes with the GUI control's host.");
+        /// <summary>
+        /// A positive interval starts (or sets the interval of) a timer that reads the group each
+        /// cycle, leaving parameters protected by edit as they are; 0 stops it. The GUI that knows
+        /// the id hears of each cycle and of the end.
+        /// </summary>
+        public bool CyclicRefreshGroupParameter(int nMilliseconds, string aCyclicRefreshId, string aGroupId, string aAspect, bool aReadChilds)
+        {
+            if (nMilliseconds <= 0)
+            {
+                var owner = CycleOwner(aCyclicRefreshId);
+                if (!EndCycle(aCyclicRefreshId)) return false;
+                owner?.Thread.Post(_ => owner.Gui.GuiCyclicRefresh(false, aCyclicRefreshId), null);
+                return true;
+            }
+            var group = m_DataSetRoot.Find(aGroupId);
+            if (group == null) return false;
+            if (!m_Cycles.TryGetValue(aCyclicRefreshId, out var timer))
+            {
+                timer = new System.Windows.Forms.Timer();
+                timer.Tick += (sender, e) => Cycle(aCyclicRefreshId, group, aReadChilds);
+                m_Cycles[aCyclicRefreshId] = timer;
+            }
+            timer.Interval = nMilliseconds;
+            timer.Start();
+            return true;
+        }
 
-        // Reads and writes complete at once, so none is ever pending.
-        public bool CancelReadWriteParameter(string aInvokeId) => true;
+        private GuiLink CycleOwner(string aCyclicRefreshId) => Guis().FirstOrDefault(l => l.Gui.IsValidCyclicRefreshId(aCyclicRefreshId));
+
+        private bool EndCycle(string aCyclicRefreshId)
+        {
+            if (!m_Cycles.TryGetValue(aCyclicRefreshId, out var timer)) return false;
+            m_Cycles.Remove(aCyclicRefreshId);
+            timer.Dispose();
+            return true;
+        }
+
+        /// <summary>One cycle; a device that does not answer ends the cycle.</summary>
+        private void Cycle(string aCyclicRefreshId, DtmGroup group, bool aReadChilds)
+        {
+            var owner = CycleOwner(aCyclicRefreshId);
+            if (owner == null) { EndCycle(aCyclicRefreshId); return; }
+            var success = Read(group.Parameters(aReadChilds).Where(p => !p.ProtectedByEdit));
+            if (!success) EndCycle(aCyclicRefreshId);
+            owner.Gui.GuiCyclicRefresh(success, aCyclicRefreshId);
+        }
+
+        /// <summary>The answers not yet given to the GUI of the invoke id are dropped.</summary>
+        public bool CancelReadWriteParameter(string aInvokeId)
+        {
+            lock (m_Answers) m_Answers.RemoveAll(a => a.Link.InvokeId == aInvokeId);
+            return true;
+        }
 
         public bool EditParameter(string aInvokeId, IGUIParameter aParameter, object aNewValue)
         {
@@ -101,7 +226,7 @@ namespace DtmRuntime
             var parameter = (DtmParameter)aParameter;
             if (!parameter.IsExecutable(UserLevel)) return false;
             m_Device.Write(new Dictionary<string, string> { [parameter.Name] = parameter.Value },
-                success => CommunicationDone?.Invoke(aParameterActionId, false, success));
+                success => Post(aParameterActionId, gui => gui.SetGUIDoneWriteParameter(aParameterActionId, success)));
             return true;
         }
     }

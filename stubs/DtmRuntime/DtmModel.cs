@@ -133,7 +133,8 @@ namespace DtmRuntime
         public string get_ControlViewOption(string aName = "ViewOption") => string.Empty;
         public bool IsDirectMode => false;
 
-        public string GetParameterPersistentValue(string aParameterName) => FindParameter(aParameterName)?.PersistentValue;
+        /// <summary>The parameter's value in the data set, the one the GUI shows.</summary>
+        public string GetParameterPersistentValue(string aParameterName) => FindParameter(aParameterName)?.Value;
 
         public void SetParameter(string aParameterName, int aUserLevel, string aValue)
         {
