@@ -139,7 +139,12 @@ namespace DtmRuntime
             var group = m_DataSetRoot.Find(aGroupId);
             if (group == null) return false;
             var success = Read(group.Parameters(aWithChilds));
-            Post(aInvokeId, gui => gui.SetGUIDoneReadNodeParameter(aInvokeId, success));
+            Post(aInvokeId, gui =>
+            {
+                // The data read changes what the GUI shows.
+                if (success) gui.UpdateGUIControl(false);
+                gui.SetGUIDoneReadNodeParameter(aInvokeId, success);
+            });
             return true;
         }
 

@@ -87,7 +87,7 @@ Namespace ApplicationArea
           Me.ShowNode()
         Case CGUIControlEventData.eId.SetLanguage
           Me.ShowNode()
-        Case CGUIControlEventData.eId.UpdateParameterStates, CApplAreaEventData.eId.UpdateParameterActionDone
+        Case CGUIControlEventData.eId.UpdateParameterStates, CApplAreaEventData.eId.UpdateParameterActionDone, CGUIControlEventData.eId.UpdateGUI
           Me.RefreshValues()
         Case CGUIControlEventData.eId.PAvalidate, CApplAreaEventData.eId.DoParameterAction
           Me.CommitPendingEdit()
