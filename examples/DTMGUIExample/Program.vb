@@ -64,7 +64,7 @@ Module Program
         lGui.Dock = DockStyle.Fill
         Dim lForm As New Form()
         lForm.Text = "DTM GUI example"
-        lForm.ClientSize = New Size(952, 560)
+        lForm.ClientSize = New Size(1180, 600)
         lForm.Controls.Add(lGui)
         AddHandler lForm.Shown, Sub()
                                     lRuntime.Mirror.AttachGui(CDeviceGUIControl.GuiInvokeId, lGui)
