@@ -1,7 +1,5 @@
 Option Strict On
 Option Explicit On
-Imports System.Reflection
-Imports MIDETRA.DTM.Global.Tracing
 Imports MIDETRA.DTM.GUI.Interface
 Imports MIDETRA.DTM.GUI.Interface.Remoting
 Imports MIDETRA.DTM.GUI.Pattern.Mediator
@@ -76,9 +74,6 @@ Namespace ApplicationArea
         Case CApplAreaEventData.eId.SetApplicationData
           Dim lData As CApplAreaEventData = DirectCast(aEventData, CApplAreaEventData)
           m_ApplicationData = lData.ApplicationData
-          If lData.ConfigurationEntries IsNot Nothing Then
-            Me.SetConfiguration(lData.ConfigurationEntries)
-          End If
         Case CNavigationAreaEventData.eId.AfterGUISelectedNode
           m_Node = DirectCast(aEventData, CNavigationAreaEventData).NavigationNode
           Me.ShowNode()
@@ -301,33 +296,6 @@ Namespace ApplicationArea
       Me.ChangedGUI(lEventData, Me)
     End Sub
 #End Region
-
-    Private Sub SetConfiguration(ByVal aConfEntries As Hashtable)
-      For Each lKey As String In aConfEntries.Keys
-        Dim lConfEntry As String = aConfEntries.Item(lKey).ToString().Trim()
-        Dim lConfEntryApplied As Boolean = False
-        Dim bUnknown As Boolean = False
-        Select Case lKey
-          Case "BACKCOLOR"
-            Dim lColor As Color = CGUIHelpers.ColorFromConfiguration(lConfEntry)
-            If Not lColor.IsEmpty Then
-              m_Panel.BackColor = lColor
-              lConfEntryApplied = True
-            End If
-          Case Else
-            bUnknown = True
-        End Select
-
-        If Not lConfEntryApplied Then
-          Dim lTableName As String = System.Enum.GetName(GetType(TableNames), TableNames.eAppl)
-          If bUnknown Then
-            Me.ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Item(CGUIMessages.Keys.CONFIGURATION_ENTRY_UNKNOWN), lTableName, lKey), MethodBase.GetCurrentMethod(), ITracer.RTSeverity.ErrorLevel1), Me)
-          Else
-            Me.ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Item(CGUIMessages.Keys.CONFIGURATION_ENTRY_INVALID), lTableName, lKey), MethodBase.GetCurrentMethod(), ITracer.RTSeverity.ErrorLevel2), Me)
-          End If
-        End If
-      Next lKey
-    End Sub
 
   End Class
 

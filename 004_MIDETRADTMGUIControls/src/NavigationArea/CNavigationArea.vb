@@ -1,7 +1,5 @@
 Option Strict On
 Option Explicit On
-Imports System.Reflection
-Imports MIDETRA.DTM.Global.Tracing
 Imports MIDETRA.DTM.GUI.Interface
 Imports MIDETRA.DTM.GUI.Interface.Remoting
 Imports MIDETRA.DTM.GUI.Pattern.Mediator
@@ -51,9 +49,6 @@ Namespace NavigationArea
       Select Case aEventData.EventId
         Case CNavigationAreaEventData.eId.SetNavigationConfig
           Dim lData As CNavigationAreaEventData = DirectCast(aEventData, CNavigationAreaEventData)
-          If lData.ConfigurationEntries IsNot Nothing Then
-            Me.SetConfiguration(lData.ConfigurationEntries)
-          End If
           m_RootNode = lData.NavigationNode
           Me.FillTree()
         Case CNavigationAreaEventData.eId.UpdateSelectedNode
@@ -142,33 +137,6 @@ Namespace NavigationArea
     Private Sub m_Tree_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles m_Tree.AfterSelect
       If m_bSelecting OrElse e.Node Is Nothing Then Exit Sub
       Me.ReportSelectedNode(e.Node)
-    End Sub
-
-    Private Sub SetConfiguration(ByVal aConfEntries As Hashtable)
-      For Each lKey As String In aConfEntries.Keys
-        Dim lConfEntry As String = aConfEntries.Item(lKey).ToString().Trim()
-        Dim lConfEntryApplied As Boolean = False
-        Dim bUnknown As Boolean = False
-        Select Case lKey
-          Case "BACKCOLOR"
-            Dim lColor As Color = CGUIHelpers.ColorFromConfiguration(lConfEntry)
-            If Not lColor.IsEmpty Then
-              m_Tree.BackColor = lColor
-              lConfEntryApplied = True
-            End If
-          Case Else
-            bUnknown = True
-        End Select
-
-        If Not lConfEntryApplied Then
-          Dim lTableName As String = System.Enum.GetName(GetType(TableNames), TableNames.eNavigation)
-          If bUnknown Then
-            Me.ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Item(CGUIMessages.Keys.CONFIGURATION_ENTRY_UNKNOWN), lTableName, lKey), MethodBase.GetCurrentMethod(), ITracer.RTSeverity.ErrorLevel1), Me)
-          Else
-            Me.ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Item(CGUIMessages.Keys.CONFIGURATION_ENTRY_INVALID), lTableName, lKey), MethodBase.GetCurrentMethod(), ITracer.RTSeverity.ErrorLevel2), Me)
-          End If
-        End If
-      Next lKey
     End Sub
 
   End Class

@@ -95,7 +95,7 @@ Namespace ToolBar
 
     ''' <summary>
     ''' Offline the communication buttons are hidden, and PrintParameter is hidden when the
-    ''' function is not printable. An entry named like a button hides it with "false".
+    ''' function is not printable.
     ''' </summary>
     Private Sub SetConfig(ByVal aEventData As CToolBarEventData)
       For Each lButton As CToolBarButton In m_Buttons.Values
@@ -123,32 +123,16 @@ Namespace ToolBar
         Dim lConfEntry As String = aConfEntries.Item(lKey).ToString().Trim()
         Dim lConfEntryApplied As Boolean = False
         Dim bUnknown As Boolean = False
-        Dim lButton As CToolBarButton = Me.FindButton(lKey)
-        If lButton IsNot Nothing Then
-          Dim bVisible As Boolean
-          If Boolean.TryParse(lConfEntry, bVisible) Then
-            lButton.Visible = lButton.Visible AndAlso bVisible
-            lConfEntryApplied = True
-          End If
-        Else
-          Select Case lKey
-            Case "BACKCOLOR"
-              Dim lColor As Color = CGUIHelpers.ColorFromConfiguration(lConfEntry)
-              If Not lColor.IsEmpty Then
-                Me.BackColor = lColor
-                m_ToolBar.BackColor = lColor
-                lConfEntryApplied = True
-              End If
-            Case ConfigKeyCyclicRefreshInterval
-              Dim nMilliseconds As Integer
-              If Integer.TryParse(lConfEntry, nMilliseconds) AndAlso nMilliseconds > 0 Then
-                m_CyclicRefreshInterval = nMilliseconds
-                lConfEntryApplied = True
-              End If
-            Case Else
-              bUnknown = True
-          End Select
-        End If
+        Select Case lKey
+          Case ConfigKeyCyclicRefreshInterval
+            Dim nMilliseconds As Integer
+            If Integer.TryParse(lConfEntry, nMilliseconds) AndAlso nMilliseconds > 0 Then
+              m_CyclicRefreshInterval = nMilliseconds
+              lConfEntryApplied = True
+            End If
+          Case Else
+            bUnknown = True
+        End Select
 
         If Not lConfEntryApplied Then
           Dim lTableName As String = System.Enum.GetName(GetType(TableNames), TableNames.eToolbar)
@@ -160,18 +144,6 @@ Namespace ToolBar
         End If
       Next lKey
     End Sub
-
-    ''' <summary>
-    ''' The button whose name matches the key in any case, Nothing when none does.
-    ''' </summary>
-    Private Function FindButton(ByVal aKey As String) As CToolBarButton
-      For Each lName As String In m_Buttons.Keys
-        If String.Compare(lName, aKey, True) = 0 Then
-          Return Me.Buttons(lName)
-        End If
-      Next
-      Return Nothing
-    End Function
 
     Private Sub m_ToolBar_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs) Handles m_ToolBar.ButtonClick
       Dim lButton As CToolBarButton = DirectCast(e.Button, CToolBarButton)
