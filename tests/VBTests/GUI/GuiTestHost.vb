@@ -3,6 +3,7 @@ Imports DtmRuntime
 Imports MIDETRA.DTM.DeviceDTM.Presentation.Remoting
 Imports MIDETRA.DTM.GUI.Controls
 Imports MIDETRA.DTM.GUI.Controls.ToolBar
+Imports MIDETRA.DTM.GUI.Interface
 Imports MIDETRA.DTM.Remoting
 
 ' Windows Forms tests run one at a time, on one thread.
@@ -13,9 +14,14 @@ Imports MIDETRA.DTM.Remoting
 ''' </summary>
 Public Class CTestGUIControl
     Inherits CGUIControl
+    Implements IGUIControl
 
     Public Const GuiInvokeId As String = "GUI-1"
     Private m_bOnline As Boolean
+    ''' <summary>
+    ''' The read answers the runtime gave this GUI.
+    ''' </summary>
+    Public DoneReads As Integer
 
     Public Sub New(ByVal abOnline As Boolean)
         MyBase.New()
@@ -45,6 +51,11 @@ Public Class CTestGUIControl
             Return GuiInvokeId
         End Get
     End Property
+
+    Private Function CountDoneRead(ByVal astrId As String, ByVal abSuccess As Boolean) As Boolean Implements IGUIControl.SetGUIDoneReadNodeParameter
+        DoneReads += 1
+        Return SetGUIDoneReadNodeParameter(astrId, abSuccess)
+    End Function
 
 End Class
 
