@@ -14,7 +14,6 @@ Namespace ActionArea
 
         Private m_GUIDataServer As IGUIDataServer = Nothing
         Private m_IsOnline As Boolean
-        Private m_ConfigurationEntries As Hashtable = Nothing
         Private m_Button As ActionAreaButton = Nothing
 
         Public Sub New(ByVal aEventId As Integer, ByVal aGUIDataServer As IGUIDataServer, ByVal aIsOnline As Boolean)
@@ -38,15 +37,6 @@ Namespace ActionArea
             Get
                 Return m_IsOnline
             End Get
-        End Property
-
-        Public Property ConfigurationEntries() As Hashtable
-            Get
-                Return m_ConfigurationEntries
-            End Get
-            Set(ByVal Value As Hashtable)
-                m_ConfigurationEntries = Value
-            End Set
         End Property
 
         Public ReadOnly Property Button() As ActionAreaButton

@@ -16,8 +16,6 @@ Namespace ApplicationArea
 #Region "Privates"
     Private m_ApplicationData As IGUIApplicationArea = Nothing
     Private m_bIsOnline As Boolean = False
-    Private m_ConfigurationEntries As Hashtable = Nothing
-    Private m_ApplicationPath As String = String.Empty
     Private m_Parameter As IGUIParameter = Nothing
     Private m_Node As IGUINavigationNode = Nothing
     Private m_NewValue As Object = Nothing
@@ -51,27 +49,6 @@ Namespace ApplicationArea
       Get
         Return m_bIsOnline
       End Get
-    End Property
-
-    ''' <summary>
-    ''' Entries of the eAppl table.
-    ''' </summary>
-    Public Property ConfigurationEntries() As Hashtable
-      Get
-        Return m_ConfigurationEntries
-      End Get
-      Set(ByVal Value As Hashtable)
-        m_ConfigurationEntries = Value
-      End Set
-    End Property
-
-    Public Property ApplicationPath() As String
-      Get
-        Return m_ApplicationPath
-      End Get
-      Set(ByVal Value As String)
-        m_ApplicationPath = Value
-      End Set
     End Property
 
     ''' <summary>

@@ -12,7 +12,6 @@ Namespace IdentificationArea
         Inherits CGUIEventData
 
         Private m_GUIDataServer As IGUIDataServer
-        Private m_ConfigurationEntries As Hashtable = Nothing
 
         Public Sub New(ByVal aEventId As Integer, ByVal aGUIDataServer As IGUIDataServer)
             MyBase.New(aEventId)
@@ -23,15 +22,6 @@ Namespace IdentificationArea
             Get
                 Return m_GUIDataServer
             End Get
-        End Property
-
-        Public Property ConfigurationEntries() As Hashtable
-            Get
-                Return m_ConfigurationEntries
-            End Get
-            Set(ByVal Value As Hashtable)
-                m_ConfigurationEntries = Value
-            End Set
         End Property
 
     End Class

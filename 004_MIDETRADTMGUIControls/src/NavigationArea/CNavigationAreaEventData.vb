@@ -16,7 +16,6 @@ Namespace NavigationArea
 #Region "Privates"
     Private m_GUIDataServer As IGUIDataServer = Nothing
     Private m_bIsOnline As Boolean = False
-    Private m_ConfigurationEntries As Hashtable = Nothing
     Private m_NavigationNode As IGUINavigationNode = Nothing
     Private m_SelectedNodeKey As String = String.Empty
     Private m_SelectedNodeIndex As Integer = -1
@@ -48,18 +47,6 @@ Namespace NavigationArea
       Get
         Return m_bIsOnline
       End Get
-    End Property
-
-    ''' <summary>
-    ''' Entries of the eNavigation table.
-    ''' </summary>
-    Public Property ConfigurationEntries() As Hashtable
-      Get
-        Return m_ConfigurationEntries
-      End Get
-      Set(ByVal Value As Hashtable)
-        m_ConfigurationEntries = Value
-      End Set
     End Property
 
     ''' <summary>

@@ -13,8 +13,6 @@ Namespace OfflineParametersWarningArea
         Inherits CGUIEventData
 
         Private m_GUIDataServer As IGUIDataServer = Nothing
-        Private m_ConfigurationEntries As Hashtable = Nothing
-        Private m_ApplicationPath As String = String.Empty
 
         Public Sub New(ByVal aEventId As Integer)
             MyBase.New(aEventId)
@@ -29,24 +27,6 @@ Namespace OfflineParametersWarningArea
             Get
                 Return m_GUIDataServer
             End Get
-        End Property
-
-        Public Property ConfigurationEntries() As Hashtable
-            Get
-                Return m_ConfigurationEntries
-            End Get
-            Set(ByVal Value As Hashtable)
-                m_ConfigurationEntries = Value
-            End Set
-        End Property
-
-        Public Property ApplicationPath() As String
-            Get
-                Return m_ApplicationPath
-            End Get
-            Set(ByVal Value As String)
-                m_ApplicationPath = Value
-            End Set
         End Property
 
     End Class

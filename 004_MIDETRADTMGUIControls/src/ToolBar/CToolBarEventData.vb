@@ -16,7 +16,6 @@ Namespace ToolBar
     Private m_GUIDataServer As IGUIDataServer = Nothing
     Private m_bIsFunctionPrintable As Boolean = False
     Private m_bIsOnline As Boolean = False
-    Private m_ConfigurationEntries As Hashtable = Nothing
     Private m_Button As CToolBarButton = Nothing
     Private m_MenuItem As MenuItem = Nothing
 #End Region
@@ -49,18 +48,6 @@ Namespace ToolBar
       Get
         Return m_bIsOnline
       End Get
-    End Property
-
-    ''' <summary>
-    ''' Entries of the eToolbar table.
-    ''' </summary>
-    Public Property ConfigurationEntries() As Hashtable
-      Get
-        Return m_ConfigurationEntries
-      End Get
-      Set(ByVal Value As Hashtable)
-        m_ConfigurationEntries = Value
-      End Set
     End Property
 
     Public ReadOnly Property Button() As CToolBarButton

@@ -88,6 +88,16 @@ Namespace GUI.Pattern.Mediator
             End Get
         End Property
 
+        ''' <summary>
+        ''' The entries of the configuration table of the area an event configures.
+        ''' </summary>
+        Public Property ConfigurationEntries() As Hashtable
+
+        ''' <summary>
+        ''' The DTM's folder, against which configured files (images) are found.
+        ''' </summary>
+        Public Property ApplicationPath() As String = String.Empty
+
     End Class
 
 End Namespace
