@@ -14,7 +14,6 @@ Namespace Remoting
 
         Private m_ChannelId As String = Nothing
         Private m_Creator As CRemoteProxy = Nothing
-        Private m_Stub As CRemoteStub = Nothing
 
         Protected Sub New(ByVal aChannelId As String)
             m_ChannelId = aChannelId
@@ -35,11 +34,10 @@ Namespace Remoting
         Public MustOverride ReadOnly Property RemoteType() As System.Type
 
         ''' <summary>
-        ''' Takes the stub found by CreateRemote. A derived proxy accepts only a stub that
-        ''' implements its RemoteType.
+        ''' Takes the stub found by CreateRemote. A derived proxy keeps it, and accepts only a stub
+        ''' that implements its RemoteType.
         ''' </summary>
         Protected Overridable Function Attach(ByVal aStub As CRemoteStub) As Boolean
-            m_Stub = aStub
             Return True
         End Function
 
