@@ -70,6 +70,7 @@ Module Program
                                     lRuntime.Mirror.AttachGui(CDeviceGUIControl.GuiInvokeId, lGui)
                                     If lGui.InitGUIControl(lDataServer) Then
                                         lGui.InitGUIControlCompleted()
+                                        lRuntime.SetCommunication(True)
                                         lGui.SetGUICommunication(True)
                                         lGui.SetGUISelectNode("Setup")
                                     End If

@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
+using MIDETRA.DTM.DeviceDTM.Business;
 using MIDETRA.DTM.GUI.Interface;
 using MIDETRA.DTM.GUI.Interface.Remoting;
 using MIDETRA.DTM.Remoting;
@@ -90,12 +91,18 @@ namespace DtmRuntime
             }, null);
         }
 
+        /// <summary>Gives every GUI the news once the current call has returned.</summary>
+        private void PostToGuis(Action<IGUIControl> news)
+        {
+            foreach (var link in Guis())
+                link.Thread.Post(_ => news(link.Gui), null);
+        }
+
         public void SetCurrentLanguageId(int aLanguageId)
         {
             if (!m_LanguageIds.Contains(aLanguageId)) return;
             CurrentLanguageId = aLanguageId;
-            foreach (var link in Guis())
-                link.Thread.Post(_ => link.Gui.SetGUILanguage(aLanguageId), null);
+            PostToGuis(gui => gui.SetGUILanguage(aLanguageId));
         }
 
         /// <summary>The data set's root for Nothing, else the root group of the function.</summary>
@@ -138,7 +145,11 @@ namespace DtmRuntime
         {
             var group = m_DataSetRoot.Find(aGroupId);
             if (group == null) return false;
+            // A read of the whole data set (no GUI's own) is news for every GUI.
+            var loadAll = aInvokeId == CGUIDataServer.LoadAllFromDeviceInvokeId;
+            if (loadAll) PostToGuis(gui => gui.NotifyLoadFromDeviceStarted());
             var success = Read(group.Parameters(aWithChilds));
+            if (loadAll) PostToGuis(gui => gui.NotifyLoadFromDeviceEnded(success));
             Post(aInvokeId, gui =>
             {
                 // The data read changes what the GUI shows.

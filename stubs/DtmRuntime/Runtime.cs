@@ -16,6 +16,7 @@ namespace DtmRuntime
         public const string ParameterizeFunction = "Parameterize";
 
         private readonly Dictionary<string, DtmGroup> m_FunctionRoots = new Dictionary<string, DtmGroup>();
+        private readonly List<DtmDataServer> m_DataServers = new List<DtmDataServer>();
 
         /// <summary>
         /// tables: a Hashtable per table name (e.g. "eIdent"); dictionary: language text per key.
@@ -57,7 +58,12 @@ namespace DtmRuntime
 
         public bool HasFunction(string functionId) => m_FunctionRoots.ContainsKey(functionId);
 
-        public DtmDataServer CreateDataServer(string functionId) => new DtmDataServer(this, functionId);
+        public DtmDataServer CreateDataServer(string functionId)
+        {
+            var server = new DtmDataServer(this, functionId);
+            lock (m_DataServers) m_DataServers.Add(server);
+            return server;
+        }
 
         /// <summary>Makes the data server of a function and registers it on the channel.</summary>
         public DtmDataServer StartDataServer(string channelId, string functionId)
@@ -72,6 +78,21 @@ namespace DtmRuntime
         {
             foreach (var parameter in DataSetRoot.Parameters(true)) parameter.PersistentValue = parameter.Value;
             return true;
+        }
+
+        /// <summary>
+        /// The host sets (or ends) the communication with the device: the device is connected or
+        /// not, and the offline parameters warning of every data server counts as online or not.
+        /// </summary>
+        public void SetCommunication(bool set)
+        {
+            Device.Connected = set;
+            lock (m_DataServers)
+                foreach (var server in m_DataServers)
+                {
+                    server.OfflineParameters_Data.CurrentConnectionState = set ? ConnectionStates.ConnectionEstablished : ConnectionStates.NotConnected;
+                    server.OfflineParameters_Data.IsCommunicationSet = set;
+                }
         }
     }
 

@@ -3,7 +3,7 @@ Imports MIDETRA.DTM.GUI.Controls.ToolBar
 
 ''' <summary>
 ''' CGUIControl over the runtime stand-in as the example joins it: disabling and locking,
-''' communication ended, language change, the offline warning area, closing and export view.
+''' communication ended, language change, the offline warning area and its read link, closing and export view.
 ''' </summary>
 Public Class CGUIControlStateTests
 
@@ -86,6 +86,23 @@ Public Class CGUIControlStateTests
             Assert.False(lArea.Visible)
             lHost.Gui.NotifyUpdateOfflineWarningState()
             Assert.False(lArea.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OfflineWarningAreaReadsTheConnectedDeviceByItsLink()
+        Using lHost As New GuiTestHost(abOnline:=False)
+            lHost.Runtime.SetCommunication(True)
+            Assert.True(lHost.Open())
+            Dim lArea As Control = lHost.Gui.OfflineParametersWarningArea
+            Dim lLink As LinkLabel = DirectCast(lArea.Controls.Find("ReadParametersLinkLabel", True).Single(), LinkLabel)
+            Assert.True(lArea.Visible)
+            Assert.True(lLink.Visible)
+
+            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(lLink, New Object() {New LinkLabelLinkClickedEventArgs(lLink.Links(0))})
+            Assert.Equal("TT-101", TestRuntime.Parameter(lHost.Runtime, "Identification", "Tag").Value)
+            Assert.True(GuiTestHost.WaitFor(Function() Not lArea.Visible))
         End Using
     End Sub
 
