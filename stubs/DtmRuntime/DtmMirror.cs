@@ -74,6 +74,12 @@ namespace DtmRuntime
             lock (m_Guis) m_Guis.RemoveAll(l => l.Gui == gui);
         }
 
+        /// <summary>The GUI of the invoke id, closed or ended by its host, gets no more answers.</summary>
+        public bool DetachGui(string invokeId)
+        {
+            lock (m_Guis) return m_Guis.RemoveAll(l => l.InvokeId == invokeId) > 0;
+        }
+
         private GuiLink[] Guis() { lock (m_Guis) return m_Guis.ToArray(); }
 
         /// <summary>Gives the GUI that owns the id its answer once the current call has returned.</summary>

@@ -1,7 +1,6 @@
 // Stands in for the DTM runtime (the host): it holds a small device data model, its field
 // device and the GUI configuration, makes the GUI data servers (CGUIDataServer) and registers
 // them on the in-process channel.
-using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
@@ -112,12 +111,12 @@ namespace DtmRuntime
         public override IGUIDataServer StartSubServer(string astrFunction) =>
             m_Runtime.HasFunction(astrFunction) ? m_Runtime.CreateDataServer(astrFunction) : null;
 
-        public override bool OpenActiveXControlRequest(string aFunctionId, string aNodeId) =>
-            throw new NotImplementedException("Opening a function's GUI comes with the GUI control's host.");
-        public override bool CloseActiveXControlRequest(string astrInvokeId) =>
-            throw new NotImplementedException("Closing a function's GUI comes with the GUI control's host.");
+        /// <summary>The host opens the GUI of an existing function.</summary>
+        public override bool OpenActiveXControlRequest(string aFunctionId, string aNodeId) => m_Runtime.HasFunction(aFunctionId);
+        public override bool CloseActiveXControlRequest(string astrInvokeId) => m_Runtime.Mirror.DetachGui(astrInvokeId);
+        /// <summary>An ending GUI gets none of its pending answers, nor any later.</summary>
         public override bool OnTerminateGUI(bool abIsDeviceDataSource, string astrInvokeId) =>
-            throw new NotImplementedException("Ending a function's GUI comes with the GUI control's host.");
+            m_Runtime.Mirror.CancelReadWriteParameter(astrInvokeId) & m_Runtime.Mirror.DetachGui(astrInvokeId);
 
         public override bool DoSaveRequest() => m_Runtime.Save();
         public override bool IsDeviceDataSource() => m_Runtime.IsDeviceDataSource;
