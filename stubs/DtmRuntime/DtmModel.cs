@@ -19,7 +19,7 @@ namespace DtmRuntime
     {
         public DtmParameter(string name, ParameterKind kind, string value, int writeLevel = 0)
         {
-            Name = name; Kind = kind; Value = value; PersistentValue = value; WriteLevel = writeLevel;
+            Name = name; Kind = kind; Value = value; WriteLevel = writeLevel;
         }
 
         public override object DispatchInterface => this;
@@ -28,8 +28,6 @@ namespace DtmRuntime
         /// <summary>Lowest user level that may change or execute the parameter.</summary>
         public int WriteLevel { get; }
         public string Value { get; set; }
-        /// <summary>The value saved in the instance data set.</summary>
-        public string PersistentValue { get; set; }
         /// <summary>Edited, not yet written to the device.</summary>
         public bool Modified { get; set; }
         /// <summary>A numeric range; a value outside it is invalid.</summary>

@@ -36,6 +36,7 @@ namespace DtmRuntime
             setup.Add(new DtmParameter("Damping", ParameterKind.ReadWrite, "1", 1) { Min = 0, Max = 32 });
             setup.Add(new DtmParameter("PrimaryValue", ParameterKind.ReadOnly, "0"));
             setup.Add(new DtmParameter("Reset", ParameterKind.Action, "1", 1));
+            DataSetRoot.Add(new DtmGroup("Service", "Service", Environment) { VisibleLevel = 2 });
             m_FunctionRoots[ParameterizeFunction] = DataSetRoot;
 
             Device["Tag"] = "TT-101";
@@ -52,8 +53,6 @@ namespace DtmRuntime
         public FieldDevice Device { get; }
         public DtmGroup DataSetRoot { get; }
         public DtmMirror Mirror { get; }
-        public bool IsDeviceDataSource { get; set; } = true;
-        public int DeviceState { get; set; }
 
         public bool HasFunction(string functionId) => m_FunctionRoots.ContainsKey(functionId);
 
@@ -70,13 +69,6 @@ namespace DtmRuntime
             var server = CreateDataServer(functionId);
             CRemoteChannel.RegisterStub(channelId, server);
             return server;
-        }
-
-        /// <summary>Saves the data set: its values become the persistent values.</summary>
-        public bool Save()
-        {
-            foreach (var parameter in DataSetRoot.Parameters(true)) parameter.PersistentValue = parameter.Value;
-            return true;
         }
 
         /// <summary>
@@ -118,34 +110,30 @@ namespace DtmRuntime
         public override bool OnTerminateGUI(bool abIsDeviceDataSource, string astrInvokeId) =>
             m_Runtime.Mirror.CancelReadWriteParameter(astrInvokeId) & m_Runtime.Mirror.DetachGui(astrInvokeId);
 
-        public override bool DoSaveRequest() => m_Runtime.Save();
-        public override bool IsDeviceDataSource() => m_Runtime.IsDeviceDataSource;
-        public override int DeviceState => m_Runtime.DeviceState;
+        // The data set is held in memory, every edit already in it: there is nothing more to save.
+        public override bool DoSaveRequest() => true;
+        // The data comes from the field device; the device has no state beyond its connection.
+        public override bool IsDeviceDataSource() => true;
+        public override int DeviceState => 0;
 
         public override IGUIFunctionCall GetFunctionCall(string astrFunctionCall) =>
-            m_Runtime.HasFunction(astrFunctionCall) ? new DtmFunctionCall(astrFunctionCall) : null;
-        public override IGUICommunicator Communicator => new DtmCommunicator(m_Runtime.Device);
-        public override IGUIDataState DataState => new DtmDataState(m_Runtime.DataSetRoot);
+            m_Runtime.HasFunction(astrFunctionCall) ? new DtmFunctionCall() : null;
+        public override IGUICommunicator Communicator => new DtmCommunicator();
+        public override IGUIDataState DataState => new DtmDataState();
     }
 
     public class DtmFunctionCall : CRemoteStub, IGUIFunctionCall
     {
-        public DtmFunctionCall(string functionId) { FunctionId = functionId; }
         public override object DispatchInterface => this;
-        public string FunctionId { get; }
     }
 
     public class DtmCommunicator : CRemoteStub, IGUICommunicator
     {
-        public DtmCommunicator(FieldDevice device) { Device = device; }
         public override object DispatchInterface => this;
-        public FieldDevice Device { get; }
     }
 
     public class DtmDataState : CRemoteStub, IGUIDataState
     {
-        public DtmDataState(DtmGroup dataSetRoot) { DataSetRoot = dataSetRoot; }
         public override object DispatchInterface => this;
-        public DtmGroup DataSetRoot { get; }
     }
 }

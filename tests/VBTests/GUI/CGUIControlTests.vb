@@ -27,6 +27,8 @@ Public Class CGUIControlTests
             Assert.Equal(1, lHost.Tree.Nodes.Count)
             Dim lRoot As TreeNode = lHost.Tree.Nodes(0)
             Assert.Equal({"Device", "Identification", "Setup"}, {lRoot.Text, lRoot.Nodes(0).Text, lRoot.Nodes(1).Text})
+            ' the Service group is seen from user level 2 on
+            Assert.Empty(lHost.Tree.Nodes.Find("Service", True))
             Assert.Same(lRoot, lHost.Tree.SelectedNode)
         End Using
     End Sub
@@ -66,6 +68,9 @@ Public Class CGUIControlTests
             Assert.True(lHost.Button(ToolBarButtons.WriteParameter).Pushed)
             Assert.True(GuiTestHost.WaitFor(Function() Not lHost.Button(ToolBarButtons.WriteParameter).Pushed))
             Assert.Equal("TT-102", lHost.Runtime.Device("Tag"))
+
+            lHost.ChooseMenuEntry(ToolBarButtons.PrintParameter, 0)
+            Assert.Equal({"Identification", "Tag = TT-102", "SerialNumber = 4711"}, lHost.Runtime.Mirror.Printout)
         End Using
     End Sub
 

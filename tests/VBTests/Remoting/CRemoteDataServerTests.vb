@@ -84,7 +84,7 @@ Public Class CRemoteDataServerTests
             Dim lMirror As IGUIMirror = lRemote.Mirror
             Dim lRoot As IGUINavigationNode = lMirror.GetRootGroupOfFunction(Runtime.ParameterizeFunction)
             Assert.IsType(Of CRemoteNavigationNode)(lRoot)
-            Assert.Equal(2, lRoot.ChildNodeCount)
+            Assert.Equal(3, lRoot.ChildNodeCount)
             Assert.Equal("Setup", lRoot.ChildNode(1).Key)
             Assert.Equal("Setup", lMirror.GetGroup("Setup").Text)
             Assert.Null(lMirror.GetGroup("NoSuchGroup"))
