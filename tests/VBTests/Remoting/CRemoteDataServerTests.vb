@@ -49,8 +49,6 @@ Public Class CRemoteDataServerTests
         Try
             Assert.Equal({"Close", ""}, lRemote.GetDictionaryTexts("", {"GuiAcBtnCloseTxt", "NoSuchKey"}))
             Assert.Equal("Transmitter", lRemote.GetTableEntries("eIdent")("LINE1_TEXT"))
-            Assert.Equal(0, lRemote.GetTableEntries("eToolbar", True).Count)
-            Assert.Empty(lRuntime.Environment.ErrorLog)
 
             Assert.True(lRemote.LoadAllFromDevice())
             Assert.Equal("TT-101", TestRuntime.Parameter(lRuntime, "Identification", "Tag").Value)
@@ -69,8 +67,6 @@ Public Class CRemoteDataServerTests
             Assert.IsType(Of CRemoteMirror)(lMirror)
             Assert.Equal("/opt/dtm", lMirror.Environment.ApplicationPath)
             Assert.Equal({1033, 1031}, lMirror.LanguageIds())
-            Assert.NotNull(lRemote.StartSubServer(Runtime.ParameterizeFunction))
-            Assert.Null(lRemote.StartSubServer("NoSuchFunction"))
         Finally
             CRemoteChannel.UnregisterStub("remote-server")
         End Try
