@@ -6,7 +6,7 @@ Imports MIDETRA.DTM.Remoting
 ''' <summary>
 ''' The server side of the GUI data: made by the DTM runtime with the device data model's
 ''' mirror, the configuration tables (a Hashtable per table name, e.g. "eMain", "eIdent") and
-''' the dictionary of language texts. It creates the data objects of the GUI areas and reaches
+''' the language texts of each language (a Hashtable of texts by key per language id). It creates the data objects of the GUI areas and reaches
 ''' the GUIs registered as observers. What only the runtime knows (sub servers, function calls,
 ''' the data source, the device state, saving) the runtime's own data server answers.
 ''' </summary>
@@ -42,7 +42,7 @@ Public MustInherit Class CGUIDataServer
 #Region "Class Variables"
     Private m_Mirror As IGUIMirror = Nothing
     Private m_Tables As Hashtable = Nothing
-    Private m_Dictionary As Hashtable = Nothing
+    Private m_Dictionaries As Hashtable = Nothing
     Private m_OfflineParametersWarningData As CGUIOfflineParametersWarningData = Nothing
     ''' <summary>
     ''' The registered observers, each as DictionaryEntry(context, observer).
@@ -51,11 +51,11 @@ Public MustInherit Class CGUIDataServer
 #End Region
 
 #Region "Constructor"
-    Protected Sub New(ByVal aMirror As IGUIMirror, ByVal aTables As Hashtable, ByVal aDictionary As Hashtable)
+    Protected Sub New(ByVal aMirror As IGUIMirror, ByVal aTables As Hashtable, ByVal aDictionaries As Hashtable)
         MyBase.New()
         m_Mirror = aMirror
         m_Tables = aTables
-        m_Dictionary = aDictionary
+        m_Dictionaries = aDictionaries
     End Sub
 #End Region
 
@@ -141,7 +141,7 @@ Public MustInherit Class CGUIDataServer
 
     ''' <summary>
     ''' One text per key, in the order of the keys; a key the dictionary lacks gives an empty
-    ''' text. The server holds one dictionary, whatever its name.
+    ''' text. The server holds one dictionary per language, whatever its name.
     ''' </summary>
     Public Function GetDictionaryTexts(ByVal astrDictionary As String, ByVal astrKeys() As String) As String() Implements IGUIDataServer.GetDictionaryTexts
         Dim lTexts(astrKeys.Length - 1) As String
@@ -151,11 +151,16 @@ Public MustInherit Class CGUIDataServer
         Return lTexts
     End Function
 
+    ''' <summary>
+    ''' The text in the mirror's current language.
+    ''' </summary>
     Public Function GetLanguageText(ByVal astrKey As String) As String Implements IGUIDataServer.GetLanguageText
-        If m_Dictionary Is Nothing OrElse Not m_Dictionary.ContainsKey(astrKey) Then
+        Dim lDictionary As Hashtable = Nothing
+        If m_Dictionaries IsNot Nothing Then lDictionary = CType(m_Dictionaries(m_Mirror.CurrentLanguageId), Hashtable)
+        If lDictionary Is Nothing OrElse Not lDictionary.ContainsKey(astrKey) Then
             Return String.Empty
         End If
-        Return CStr(m_Dictionary(astrKey))
+        Return CStr(lDictionary(astrKey))
     End Function
 
     ''' <summary>

@@ -85,6 +85,12 @@ Public Class CRemoteMirror
         Return m_Mirror.LanguageIds()
     End Function
 
+    Public ReadOnly Property CurrentLanguageId() As Integer Implements IGUIMirror.CurrentLanguageId
+        Get
+            Return m_Mirror.CurrentLanguageId
+        End Get
+    End Property
+
     Public Sub SetCurrentLanguageId(ByVal aLanguageId As Integer) Implements IGUIMirror.SetCurrentLanguageId
         m_Mirror.SetCurrentLanguageId(aLanguageId)
     End Sub

@@ -454,6 +454,8 @@ Public Class CGUIControl
                     Dim lFont As System.Drawing.Font = CGUIHelpers.FontFromConfiguration(lConfEntry)
                     If lFont IsNot Nothing Then
                         Me.Font = lFont
+                        ' Mono scales the docked panels to the new font without laying them out again.
+                        Me.PerformLayout()
                         lConfEntryApplied = True
                     End If
                 Case "FRAME_WIDTH"

@@ -54,7 +54,11 @@ Module Program
         For Each lName As String In {"eNavigation", "eAppl", "eActionArea", "eStatusBar"}
             lTables(lName) = New Hashtable()
         Next
-        Dim lRuntime As New Runtime(lTables, New Hashtable(), Application.StartupPath, System.IO.Path.GetTempPath())
+        ' The texts of the runtime's two languages, English (1033) and German (1031).
+        Dim lDictionaries As New Hashtable From {
+            {1033, New Hashtable From {{"GuiMsgPrivateFunctionScreenshotTaken", "The view was exported"}}},
+            {1031, New Hashtable From {{"GuiMsgPrivateFunctionScreenshotTaken", "Die Ansicht wurde exportiert"}}}}
+        Dim lRuntime As New Runtime(lTables, lDictionaries, Application.StartupPath, System.IO.Path.GetTempPath())
         lRuntime.Mirror.UserLevel = 1
         lRuntime.StartDataServer(CDeviceGUIControl.GuiInvokeId, Runtime.ParameterizeFunction)
         Dim lDataServer As New CRemoteDataServer(CDeviceGUIControl.GuiInvokeId)

@@ -155,7 +155,8 @@ namespace DtmRuntime
             var loadAll = aInvokeId == CGUIDataServer.LoadAllFromDeviceInvokeId;
             if (loadAll) PostToGuis(gui => gui.NotifyLoadFromDeviceStarted());
             var success = Read(group.Parameters(aWithChilds));
-            if (loadAll) PostToGuis(gui => gui.NotifyLoadFromDeviceEnded(success));
+            // The data read changes what every GUI shows.
+            if (loadAll) PostToGuis(gui => { gui.NotifyLoadFromDeviceEnded(success); if (success) gui.UpdateGUIControl(false); });
             Post(aInvokeId, gui =>
             {
                 // The data read changes what the GUI shows.

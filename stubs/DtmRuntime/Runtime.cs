@@ -18,11 +18,12 @@ namespace DtmRuntime
         private readonly List<DtmDataServer> m_DataServers = new List<DtmDataServer>();
 
         /// <summary>
-        /// tables: a Hashtable per table name (e.g. "eIdent"); dictionary: language text per key.
+        /// tables: a Hashtable per table name (e.g. "eIdent"); dictionaries: per language id
+        /// (1033, 1031) a Hashtable of language texts by key.
         /// </summary>
-        public Runtime(Hashtable tables, Hashtable dictionary, string applicationPath, string userDataPath)
+        public Runtime(Hashtable tables, Hashtable dictionaries, string applicationPath, string userDataPath)
         {
-            Tables = tables; Dictionary = dictionary;
+            Tables = tables; Dictionaries = dictionaries;
             Environment = new DtmAppEnvironment(applicationPath, userDataPath);
             Device = new FieldDevice();
 
@@ -48,7 +49,7 @@ namespace DtmRuntime
         }
 
         public Hashtable Tables { get; }
-        public Hashtable Dictionary { get; }
+        public Hashtable Dictionaries { get; }
         public DtmAppEnvironment Environment { get; }
         public FieldDevice Device { get; }
         public DtmGroup DataSetRoot { get; }
@@ -93,7 +94,7 @@ namespace DtmRuntime
         private readonly Runtime m_Runtime;
 
         internal DtmDataServer(Runtime runtime, string functionId)
-            : base(runtime.Mirror, runtime.Tables, runtime.Dictionary)
+            : base(runtime.Mirror, runtime.Tables, runtime.Dictionaries)
         {
             m_Runtime = runtime; FunctionId = functionId;
         }

@@ -37,6 +37,10 @@ Namespace ApplicationArea
     Private m_bFilling As Boolean = False
     Private m_bDisabled As Boolean = False
     Private m_bLocked As Boolean = False
+    ''' <summary>
+    ''' The edit of the node's group was refused when the panel was entered last.
+    ''' </summary>
+    Private m_bGroupRefused As Boolean = False
     Private m_SplitterBackcolor As Color = SystemColors.Control
     Private m_SplitterWidth As Integer = 3
 #End Region
@@ -189,6 +193,9 @@ Namespace ApplicationArea
           End If
         End If
       Next
+      ' An empty last row takes the rest of the area, so every row keeps its height.
+      m_Panel.RowCount += 1
+      m_Panel.RowStyles.Add(New RowStyle(SizeType.Percent, 100))
     End Sub
 
     ''' <summary>
@@ -210,7 +217,7 @@ Namespace ApplicationArea
       Dim lItem As IGUINodeItem = DirectCast(aBox.Tag, IGUINodeItem)
       m_bFilling = True
       aBox.Text = m_Node.GetParameterPersistentValue(lItem.Name)
-      aBox.ReadOnly = Not lItem.IsEditable(m_UserLevel)
+      aBox.ReadOnly = m_bGroupRefused OrElse Not lItem.IsEditable(m_UserLevel)
       m_bFilling = False
     End Sub
 
@@ -286,7 +293,9 @@ Namespace ApplicationArea
       If m_Node Is Nothing Then Exit Sub
       Dim lEventData As New CApplAreaEventData(CApplAreaEventData.eId.PAbeforeEditGroup)
       lEventData.Node = m_Node
-      Me.ChangedGUI(lEventData, Me)
+      ' A group that may not be edited now stays read-only until it is entered again and accepted.
+      m_bGroupRefused = (Me.ChangedGUI(lEventData, Me) = CGUIEventData.eResult.DidNotExecute)
+      Me.RefreshValues()
     End Sub
 
     Private Sub m_Panel_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles m_Panel.Leave

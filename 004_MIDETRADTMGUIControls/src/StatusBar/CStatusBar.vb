@@ -8,8 +8,8 @@ Namespace StatusBar
 
     ''' <summary>
     ''' Status bar of the GUI. Its panels (see GetStatusBarData) show the application status and
-    ''' the communication, connection, data source, user level and progress states the GUI
-    ''' control broadcasts.
+    ''' the communication, connection, data source, user level, instance data set, device
+    ''' diagnosis and progress states the GUI control broadcasts.
     ''' </summary>
     Public Class CStatusBar
         Inherits CGUIColleague
@@ -23,6 +23,8 @@ Namespace StatusBar
             Connection
             DataSource
             UserLevel
+            InstanceDataSet
+            DeviceDiagnosis
             Progress
         End Enum
 
@@ -84,6 +86,10 @@ Namespace StatusBar
                     m_StateTexts(StatusPanels.DataSource.ToString()) = DirectCast(aEventData, CGUIControlEventData).DataSourceState.ToString()
                 Case CGUIControlEventData.eId.SetUserLevel
                     m_StateTexts(StatusPanels.UserLevel.ToString()) = DirectCast(aEventData, CGUIControlEventData).UserLevel.ToString()
+                Case CGUIControlEventData.eId.SetInstanceDataSetState
+                    m_StateTexts(StatusPanels.InstanceDataSet.ToString()) = DirectCast(aEventData, CGUIControlEventData).InstanceDataSetState.ToString()
+                Case CGUIControlEventData.eId.SetDeviceDiagnosisState
+                    m_StateTexts(StatusPanels.DeviceDiagnosis.ToString()) = DirectCast(aEventData, CGUIControlEventData).DeviceDiagnosisState.ToString()
                 Case CGUIControlEventData.eId.SetProcessProgress
                     ' A negative percentage ends the progress display.
                     Dim lPercent As Short = DirectCast(aEventData, CGUIControlEventData).ProcessProgress

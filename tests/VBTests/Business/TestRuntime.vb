@@ -15,11 +15,11 @@ Public Module TestRuntime
         If abWithOfflineParametersTable Then
             lTables("eOfflineParameters") = New Hashtable From {{"BACKCOLOR", "Yellow"}}
         End If
-        Dim lDictionary As New Hashtable From {{"GuiAcBtnCloseTxt", "Close"},
+        Dim lEnglish As New Hashtable From {{"GuiAcBtnCloseTxt", "Close"},
                                                {"GuiOfflineParametersWarningAreaParametersNotRead", "Parameters not read."},
                                                {"GuiOfflineParametersWarningAreaReadParametersLink", "Read now"},
                                                {"GuiOfflineParametersWarningAreaConnectToDevice", "Connect to the device. {0}"}}
-        Return New Runtime(lTables, lDictionary, "/opt/dtm", System.IO.Path.GetTempPath())
+        Return New Runtime(lTables, New Hashtable From {{1033, lEnglish}, {1031, New Hashtable()}}, "/opt/dtm", System.IO.Path.GetTempPath())
     End Function
 
     Public Function Parameter(ByVal aRuntime As Runtime, ByVal astrGroup As String, ByVal astrName As String) As DtmParameter

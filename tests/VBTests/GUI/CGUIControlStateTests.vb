@@ -1,9 +1,11 @@
 Imports System.IO
 Imports MIDETRA.DTM.GUI.Controls.ToolBar
+Imports MIDETRA.DTM.GUI.Interface
 
 ''' <summary>
 ''' CGUIControl over the runtime stand-in as the example joins it: disabling and locking,
-''' communication ended, language change, the offline warning area and its read link, closing and export view.
+''' communication ended, language change, the offline warning area and its read link, the status bar's states,
+''' closing and export view.
 ''' </summary>
 Public Class CGUIControlStateTests
 
@@ -61,7 +63,7 @@ Public Class CGUIControlStateTests
             Dim lCloseButton As Control = lHost.Gui.OfflineParametersWarningArea.Controls.Find("CloseAreaButton", True).Single()
             Assert.Equal("Close", lActionButton.Text)
 
-            lHost.Runtime.Dictionary("GuiAcBtnCloseTxt") = "Schließen"
+            lHost.Runtime.Dictionaries(1031) = New Hashtable From {{"GuiAcBtnCloseTxt", "Schließen"}}
             lHost.ChooseMenuEntry(ToolBarButtons.ChangeLanguage, 1)
             Assert.True(GuiTestHost.WaitFor(Function() lActionButton.Text = "Schließen"))
             Assert.Equal(1031, lHost.Runtime.Mirror.CurrentLanguageId)
@@ -94,6 +96,7 @@ Public Class CGUIControlStateTests
         Using lHost As New GuiTestHost(abOnline:=False)
             lHost.Runtime.SetCommunication(True)
             Assert.True(lHost.Open())
+            lHost.Gui.SetGUISelectNode("Identification")
             Dim lArea As Control = lHost.Gui.OfflineParametersWarningArea
             Dim lLink As LinkLabel = DirectCast(lArea.Controls.Find("ReadParametersLinkLabel", True).Single(), LinkLabel)
             Assert.True(lArea.Visible)
@@ -103,6 +106,19 @@ Public Class CGUIControlStateTests
                 .Invoke(lLink, New Object() {New LinkLabelLinkClickedEventArgs(lLink.Links(0))})
             Assert.Equal("TT-101", TestRuntime.Parameter(lHost.Runtime, "Identification", "Tag").Value)
             Assert.True(GuiTestHost.WaitFor(Function() Not lArea.Visible))
+            ' every GUI shows the values read
+            Assert.True(GuiTestHost.WaitFor(Function() lHost.ValueBox("Tag").Text = "TT-101"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusBarShowsTheStatesTheRuntimeSets()
+        Using lHost As New GuiTestHost()
+            Assert.True(lHost.Open())
+            Assert.True(lHost.Gui.SetGUIInstanceDataSetState(InstanceDataSetStates.None))
+            Assert.True(lHost.Gui.SetGUIDeviceDiagnosisState(DeviceDiagnosisStates.None))
+            Assert.Equal("None", lHost.Gui.StatusBar.Panels("InstanceDataSet").Text)
+            Assert.Equal("None", lHost.Gui.StatusBar.Panels("DeviceDiagnosis").Text)
         End Using
     End Sub
 

@@ -34,6 +34,16 @@ Public Class CGUIControlTests
     End Sub
 
     <Fact>
+    Public Sub ConfiguredFontKeepsTheStatusBarInsideTheControl()
+        Using lHost As New GuiTestHost()
+            lHost.Runtime.Tables("eMain") = New Hashtable From {{"FONT", "DejaVu Sans, 10pt"}}
+            Assert.True(lHost.Open())
+            Dim lStatusBar As Control = lHost.Gui.StatusBar
+            Assert.InRange(lHost.Gui.RectangleToClient(lStatusBar.RectangleToScreen(lStatusBar.ClientRectangle)).Bottom, 1, lHost.Gui.ClientSize.Height)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectedNodeShowsItsParameters()
         Using lHost As New GuiTestHost()
             Assert.True(lHost.Open())
@@ -188,6 +198,26 @@ Public Class CGUIControlTests
 
             lHost.Click(ToolBarButtons.CyclicRefresh)
             Assert.True(GuiTestHost.WaitFor(Function() Not lDamping.ProtectedByEdit))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GroupHeldByAnotherClientStaysReadOnlyUntilEnteredAndAccepted()
+        Using lHost As New GuiTestHost()
+            Assert.True(lHost.Open())
+            lHost.Gui.SetGUISelectNode("Setup")
+            Dim lSetup As DtmGroup = lHost.Runtime.DataSetRoot.Find("Setup")
+            Assert.True(lSetup.DoPreEdit("GUI-2"))
+
+            lHost.ValueBox("Damping").Focus()
+            Assert.True(lHost.ValueBox("Damping").ReadOnly)
+            lHost.Gui.UpdateGUIControl(False)
+            Assert.True(lHost.ValueBox("Damping").ReadOnly)
+
+            lHost.Tree.Focus()
+            Assert.True(lSetup.DoPostEdit("GUI-2"))
+            lHost.ValueBox("Damping").Focus()
+            Assert.False(lHost.ValueBox("Damping").ReadOnly)
         End Using
     End Sub
 

@@ -9,6 +9,7 @@ Namespace GUI.Interface.Remoting
         ReadOnly Property Environment() As IGUIAppEnvironment
         ReadOnly Property UserLevel() As Integer
         Function LanguageIds() As Integer()
+        ReadOnly Property CurrentLanguageId() As Integer
         Sub SetCurrentLanguageId(ByVal aLanguageId As Integer)
 
         Function GetRootGroupOfFunction(ByVal aFunctionId As String) As IGUINavigationNode
