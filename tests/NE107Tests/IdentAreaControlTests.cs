@@ -82,5 +82,33 @@ namespace NE107Tests
 			onClick.Invoke(icon, new object[] { EventArgs.Empty });
 			Assert.Equal(new[] { "7/3" }, m_host.OpenedFunctionWindows);
 		}
+
+		[Fact]
+		public void HostsBlockAndCommunicationSwitchesReachTheControlOnItsNextUpdate()
+		{
+			NE107IdentAreaControl control = Create();
+			Control icon = control.Controls["m_borderPictureBox"].Controls["m_statusIcon"];
+			MethodInfo onClick = typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance);
+			FunctionArgument block = m_args.First(a => a.Name == "BlockCyclicUpdate");
+			FunctionArgument comm = m_args.First(a => a.Name == "CommEnabled");
+			m_host.Update();
+
+			block.Value = "1";
+			m_host.Update();
+			Assert.Equal("Cyclic status update blocked", Label(control, "m_stateLabel"));
+			onClick.Invoke(icon, new object[] { EventArgs.Empty });
+
+			block.Value = "0";
+			comm.Value = "0";
+			m_host.Update();
+			Assert.Equal("Status disabled", Label(control, "m_stateLabel"));
+			onClick.Invoke(icon, new object[] { EventArgs.Empty });
+			Assert.Empty(m_host.OpenedFunctionWindows);
+
+			comm.Value = "1";
+			m_host.Update();
+			Assert.Equal("Device OK", Label(control, "m_stateLabel"));
+			Assert.Equal("Level: 2.50 m", Label(control, "m_measurementValueLabel"));
+		}
 	}
 }

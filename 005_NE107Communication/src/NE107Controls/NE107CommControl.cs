@@ -124,7 +124,9 @@ namespace NE107Controls
 			csm.StartNextPhase();
 		}
 
-		// the host's data were updated: a phase waiting for that goes on, else a due read starts
+		// the host's data were updated: a phase waiting for that goes on, else a due read starts;
+		// while the host disables communication the machine goes OFFLINE, while it blocks cyclic
+		// updates the current state is set again, so the control gets the block flag
 		public void UpdateData()
 		{
 			if (csm.AwaitingUpdateFromFramework)
@@ -134,7 +136,11 @@ namespace NE107Controls
 			}
 			bool due = m_updateCount == 0;
 			m_updateCount = (m_updateCount + 1) % csm.UpdateCycle;
-			if (due && csm.CommEnabled && !csm.BlockCyclicUpdate)
+			if (!csm.CommEnabled || csm.BlockCyclicUpdate)
+			{
+				csm.State = csm.CommEnabled ? csm.State : StatusState.OFFLINE;
+			}
+			else if (due)
 			{
 				Reread();
 			}
