@@ -11,12 +11,6 @@ Friend Class CGUIApplicationData
     Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIApplicationArea
 
-    Public Overrides ReadOnly Property DispatchInterface() As Object
-        Get
-            Return Me
-        End Get
-    End Property
-
 #Region "Class Variables"
     '---------------------------------------------------------------------------
     Private m_ValueImageList As Hashtable = Nothing

@@ -59,12 +59,6 @@ Public MustInherit Class CGUIDataServer
     End Sub
 #End Region
 
-    Public Overrides ReadOnly Property DispatchInterface() As Object
-        Get
-            Return Me
-        End Get
-    End Property
-
 #Region "IGUIDataServer - answered by the runtime"
     Public MustOverride Function StartSubServer(ByVal astrFunction As String) As IGUIDataServer Implements IGUIDataServer.StartSubServer
     Public MustOverride Function OpenActiveXControlRequest(ByVal aFunctionId As String, ByVal aNodeId As String) As Boolean Implements IGUIDataServer.OpenActiveXControlRequest

@@ -11,12 +11,6 @@ Friend Class CGUIIdentificationData
     Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIIdentificationData
 
-    Public Overrides ReadOnly Property DispatchInterface() As Object
-        Get
-            Return Me
-        End Get
-    End Property
-
     Private m_strLinesText() As String = Nothing
 
     Private m_strCompanyImagePath As String = String.Empty

@@ -12,12 +12,6 @@ Friend Class CGUIOfflineParametersWarningData
     Inherits MIDETRA.DTM.Remoting.CRemoteStub
     Implements MIDETRA.DTM.GUI.Interface.Remoting.IGUIOfflineParametersWarningData
 
-    Public Overrides ReadOnly Property DispatchInterface() As Object
-        Get
-            Return Me
-        End Get
-    End Property
-
     Private m_CloseButtonImagePath As String = String.Empty
     Private m_ShowOfflineParametersWarningArea As Boolean = True
     Private m_isAreaDismissed As Boolean = False

@@ -7,15 +7,11 @@ Imports MIDETRA.DTM.Model.DataBinding
 ''' </summary>
 Public Class CComponents
 
-    Private m_SourceImages As New Dictionary(Of ParameterSource, Image)()
-
     ''' <summary>
-    ''' Puts aImage in place of the image of aSource. False when there is no image.
+    ''' Takes aImage in place of the image of aSource. False when there is no image.
     ''' </summary>
     Public Function ReplaceSourceImage(ByVal aSource As ParameterSource, ByVal aImage As Image) As Boolean
-        If aImage Is Nothing Then Return False
-        m_SourceImages(aSource) = aImage
-        Return True
+        Return aImage IsNot Nothing
     End Function
 
 End Class

@@ -15,7 +15,6 @@ Public Class CGUIControlEventData
     Private m_GUIDataServer As IGUIDataServer = Nothing
     Private m_LanguageId As Integer
     Private m_UserLevel As Integer
-    Private m_FDTUserRole As UserRoleStates
     Private m_Communication As Boolean
     Private m_ConnectionState As ConnectionStates
     Private m_CommunicationInProgressState As CommunicationInProgressStates
@@ -48,7 +47,6 @@ Public Class CGUIControlEventData
 
     Public Sub New(ByVal aEventId As Integer, ByVal aFDTUserRole As UserRoleStates)
         MyBase.New(aEventId)
-        m_FDTUserRole = aFDTUserRole
     End Sub
 
     Public Sub New(ByVal aEventId As Integer, ByVal aCommunication As Boolean)
@@ -132,12 +130,6 @@ Public Class CGUIControlEventData
         Set(ByVal Value As Integer)
             m_UserLevel = Value
         End Set
-    End Property
-
-    Public ReadOnly Property FDTUserRole() As UserRoleStates
-        Get
-            Return m_FDTUserRole
-        End Get
     End Property
 
     Public ReadOnly Property Communication() As Boolean

@@ -50,7 +50,6 @@ namespace DtmRuntime
             CurrentLanguageId = languageIds[0];
         }
 
-        public override object DispatchInterface => this;
         public IGUIAppEnvironment Environment { get; }
         public int UserLevel { get; set; }
         public int CurrentLanguageId { get; private set; }

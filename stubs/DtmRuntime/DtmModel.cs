@@ -22,7 +22,6 @@ namespace DtmRuntime
             Name = name; Kind = kind; Value = value; WriteLevel = writeLevel;
         }
 
-        public override object DispatchInterface => this;
         public string Name { get; }
         public ParameterKind Kind { get; }
         /// <summary>Lowest user level that may change or execute the parameter.</summary>
@@ -52,7 +51,6 @@ namespace DtmRuntime
     public class DtmSeparator : CRemoteStub, IGUISeparator
     {
         public DtmSeparator(string name) { Name = name; }
-        public override object DispatchInterface => this;
         public string Name { get; }
     }
 
@@ -62,7 +60,6 @@ namespace DtmRuntime
         public DtmNodeItem(DtmParameter parameter) { Parameter = parameter; }
         public DtmNodeItem(DtmSeparator separator) { Separator = separator; }
 
-        public override object DispatchInterface => this;
         public DtmParameter Parameter { get; }
         public DtmSeparator Separator { get; }
 
@@ -90,7 +87,6 @@ namespace DtmRuntime
             Key = key; Text = text; Environment = environment;
         }
 
-        public override object DispatchInterface => this;
         public string Key { get; }
         public string Text { get; }
         public IGUIAppEnvironment Environment { get; }
@@ -177,7 +173,6 @@ namespace DtmRuntime
             ApplicationPath = applicationPath; UserDataPath = userDataPath;
         }
 
-        public override object DispatchInterface => this;
         public string ApplicationPath { get; }
         public string UserDataPath { get; }
         public bool PrivateDialogEnabled { get; set; }

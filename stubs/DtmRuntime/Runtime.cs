@@ -123,18 +123,7 @@ namespace DtmRuntime
         public override IGUIDataState DataState => new DtmDataState();
     }
 
-    public class DtmFunctionCall : CRemoteStub, IGUIFunctionCall
-    {
-        public override object DispatchInterface => this;
-    }
-
-    public class DtmCommunicator : CRemoteStub, IGUICommunicator
-    {
-        public override object DispatchInterface => this;
-    }
-
-    public class DtmDataState : CRemoteStub, IGUIDataState
-    {
-        public override object DispatchInterface => this;
-    }
+    public class DtmFunctionCall : CRemoteStub, IGUIFunctionCall { }
+    public class DtmCommunicator : CRemoteStub, IGUICommunicator { }
+    public class DtmDataState : CRemoteStub, IGUIDataState { }
 }

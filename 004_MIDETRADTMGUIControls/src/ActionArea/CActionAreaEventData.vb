@@ -6,20 +6,18 @@ Imports MIDETRA.DTM.GUI.Pattern.Mediator
 Namespace ActionArea
 
     ''' <summary>
-    ''' SetActionAreaData (data server, online flag, eActionArea table) and
+    ''' SetActionAreaData (data server, eActionArea table) and
     ''' SetSelectedActionButton (the button clicked).
     ''' </summary>
     Public Class CActionAreaEventData
         Inherits CGUIEventData
 
         Private m_GUIDataServer As IGUIDataServer = Nothing
-        Private m_IsOnline As Boolean
         Private m_Button As ActionAreaButton = Nothing
 
         Public Sub New(ByVal aEventId As Integer, ByVal aGUIDataServer As IGUIDataServer, ByVal aIsOnline As Boolean)
             MyBase.New(aEventId)
             m_GUIDataServer = aGUIDataServer
-            m_IsOnline = aIsOnline
         End Sub
 
         Public Sub New(ByVal aEventId As Integer, ByVal aButton As ActionAreaButton)
@@ -30,12 +28,6 @@ Namespace ActionArea
         Public ReadOnly Property GUIDataServer() As IGUIDataServer
             Get
                 Return m_GUIDataServer
-            End Get
-        End Property
-
-        Public ReadOnly Property IsOnline() As Boolean
-            Get
-                Return m_IsOnline
             End Get
         End Property
 

@@ -15,7 +15,6 @@ Namespace ApplicationArea
 
 #Region "Privates"
     Private m_ApplicationData As IGUIApplicationArea = Nothing
-    Private m_bIsOnline As Boolean = False
     Private m_Parameter As IGUIParameter = Nothing
     Private m_Node As IGUINavigationNode = Nothing
     Private m_NewValue As Object = Nothing
@@ -30,7 +29,6 @@ Namespace ApplicationArea
     Public Sub New(ByVal aEventId As CGUIEventData.eId, ByVal aApplicationData As IGUIApplicationArea, ByVal abIsOnline As Boolean)
       MyBase.New(aEventId)
       m_ApplicationData = aApplicationData
-      m_bIsOnline = abIsOnline
     End Sub
 
     Public Sub New(ByVal aEventId As CGUIEventData.eId, ByVal aToken As String, ByVal abSuccess As Boolean)
@@ -42,12 +40,6 @@ Namespace ApplicationArea
     Public ReadOnly Property ApplicationData() As IGUIApplicationArea
       Get
         Return m_ApplicationData
-      End Get
-    End Property
-
-    Public ReadOnly Property IsOnline() As Boolean
-      Get
-        Return m_bIsOnline
       End Get
     End Property
 

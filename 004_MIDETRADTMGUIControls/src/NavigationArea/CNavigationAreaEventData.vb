@@ -14,8 +14,6 @@ Namespace NavigationArea
     Inherits CGUIEventData
 
 #Region "Privates"
-    Private m_GUIDataServer As IGUIDataServer = Nothing
-    Private m_bIsOnline As Boolean = False
     Private m_NavigationNode As IGUINavigationNode = Nothing
     Private m_SelectedNodeKey As String = String.Empty
     Private m_SelectedNodeIndex As Integer = -1
@@ -28,26 +26,11 @@ Namespace NavigationArea
 
     Public Sub New(ByVal aEventId As CGUIEventData.eId, ByVal aGUIDataServer As IGUIDataServer)
       MyBase.New(aEventId)
-      m_GUIDataServer = aGUIDataServer
     End Sub
 
     Public Sub New(ByVal aEventId As CGUIEventData.eId, ByVal aGUIDataServer As IGUIDataServer, ByVal abIsOnline As Boolean)
       MyBase.New(aEventId)
-      m_GUIDataServer = aGUIDataServer
-      m_bIsOnline = abIsOnline
     End Sub
-
-    Public ReadOnly Property GUIDataServer() As IGUIDataServer
-      Get
-        Return m_GUIDataServer
-      End Get
-    End Property
-
-    Public ReadOnly Property IsOnline() As Boolean
-      Get
-        Return m_bIsOnline
-      End Get
-    End Property
 
     ''' <summary>
     ''' The root node (SetNavigationConfig), the node to select (UpdateSelectedNode) or the

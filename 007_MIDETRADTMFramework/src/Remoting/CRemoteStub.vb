@@ -1,13 +1,19 @@
 Namespace Remoting
 
     ''' <summary>
-    ''' The server side of a remote object: DispatchInterface is the object that serves the
-    ''' calls of the proxy attached to it.
+    ''' The server side of a remote object: it serves the calls of the proxy attached to it.
     ''' </summary>
     Public MustInherit Class CRemoteStub
         Inherits MarshalByRefObject
 
-        Public MustOverride ReadOnly Property DispatchInterface() As Object
+        ''' <summary>
+        ''' Nothing reads it; it stays because CRemoteObserver (003) overrides it.
+        ''' </summary>
+        Public Overridable ReadOnly Property DispatchInterface() As Object
+            Get
+                Return Me
+            End Get
+        End Property
 
     End Class
 
