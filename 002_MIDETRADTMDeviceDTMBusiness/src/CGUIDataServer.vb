@@ -6,9 +6,10 @@ Imports MIDETRA.DTM.Remoting
 ''' <summary>
 ''' The server side of the GUI data: made by the DTM runtime with the device data model's
 ''' mirror, the configuration tables (a Hashtable per table name, e.g. "eMain", "eIdent") and
-''' the language texts of each language (a Hashtable of texts by key per language id). It creates the data objects of the GUI areas and reaches
-''' the GUIs registered as observers. What only the runtime knows (sub servers, function calls,
-''' the data source, the device state, saving) the runtime's own data server answers.
+''' the language texts (a Hashtable of texts by key per language id). It creates the data
+''' objects of the GUI areas and reaches the GUIs registered as observers. What only the
+''' runtime knows (sub servers, function calls, the data source, the device state, saving) the
+''' runtime's own data server answers.
 ''' </summary>
 <ComVisible(False)> _
 Public MustInherit Class CGUIDataServer
