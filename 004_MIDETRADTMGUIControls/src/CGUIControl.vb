@@ -2618,7 +2618,7 @@ Public Class CGUIControl
         For Each Ctrl As Control In currentCtrl.Controls
             Dim snapshoot = GetSnapshot(Ctrl)
 
-            If Ctrl.Visible Then
+            If Ctrl.Visible AndAlso snapshoot IsNot Nothing Then
                 Return snapshoot
             End If
 
@@ -2727,7 +2727,7 @@ Public Class CGUIControl
 
         ' If navigation are has scrollbars it hight should set to maxim possible to show tree follow all items 
         actMinusedSize = Me.NavigationArea.PreferredSize
-        If actMinusedSize.Height > communaltableLayoutPanel.Height Then
+        If communaltableLayoutPanel IsNot Nothing AndAlso actMinusedSize.Height > communaltableLayoutPanel.Height Then
             ' A navigation tree taller than the panel would be cut; its extra height is added
             ' to the bitmap.
             maxHeight += (Me.NavigationArea.PreferredSize.Height - communaltableLayoutPanel.Height)
@@ -2750,7 +2750,7 @@ Public Class CGUIControl
 
         If Not bHasSnapshot Then
             For Each cont As Control In ApplicationArea.Controls
-                If TypeOf cont Is ApplicationArea.CApplPanel And Not cont.Equals(communaltableLayoutPanel) Then
+                If TypeOf cont Is ApplicationArea.CApplPanel Then
                     ReorderContent(cont, False, decorators)
                 End If
             Next cont

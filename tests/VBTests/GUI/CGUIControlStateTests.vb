@@ -140,21 +140,11 @@ Public Class CGUIControlStateTests
     Public Sub ExportViewWritesAPngIntoTheUserDataPath()
         Using lHost As New GuiTestHost()
             Assert.True(lHost.Open())
-            Dim lPath As String = lHost.Runtime.Environment.UserDataPath
-            Dim lBefore As String() = Directory.GetFiles(lPath, "Device-*.png")
+            lHost.Gui.SetGUISelectNode("Setup")
             Dim lSize As Size = lHost.Gui.Size
-            ' the user confirms the message naming the file
-            Dim lCloser As New Timer() With {.Interval = 50}
-            AddHandler lCloser.Tick, Sub()
-                                         For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                             If lForm IsNot lHost.Form Then lForm.Close()
-                                         Next
-                                     End Sub
-            lCloser.Start()
-            lHost.Click(ToolBarButtons.ExportView)
-            lCloser.Dispose()
+            Dim lControls As Integer = GuiTestHost.Find(Of Control)(lHost.Gui.ApplicationArea).Count()
 
-            Dim lFile As String = Directory.GetFiles(lPath, "Device-*.png").Except(lBefore).Single()
+            Dim lFile As String = ExportView(lHost, "Setup")
             Try
                 Using lImage As Image = Image.FromFile(lFile)
                     Assert.Equal(Imaging.ImageFormat.Png.Guid, lImage.RawFormat.Guid)
@@ -164,7 +154,78 @@ Public Class CGUIControlStateTests
             End Try
             Assert.Equal(DockStyle.Fill, lHost.Gui.Dock)
             Assert.Equal(lSize, lHost.Gui.Size)
+            ' the labels laid over the value boxes for drawing are gone again
+            Assert.Equal(lControls, GuiTestHost.Find(Of Control)(lHost.Gui.ApplicationArea).Count())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ExportViewDrawsTheSnapshotOfAResizableExternalView()
+        Using lHost As New GuiTestHost()
+            Assert.True(lHost.Open())
+            Dim lView As New CSnapshotView()
+            lHost.Gui.ApplicationArea.Controls.Add(lView)
+            lView.BringToFront()
+
+            Dim lFile As String = ExportView(lHost, "Device")
+            Try
+                Assert.Equal(1, lView.Snapshots)
+                Using lImage As New Bitmap(lFile)
+                    Dim lY As Integer = lHost.Gui.IdentificationArea.Height + lHost.Gui.ToolBar.Height + 2
+                    Assert.Equal(Color.Magenta.ToArgb(), lImage.GetPixel(lHost.Gui.ApplicationArea.Left + 5, lY + 3).ToArgb())
+                End Using
+            Finally
+                File.Delete(lFile)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A private function's view that draws itself into a bitmap for the export.
+    ''' </summary>
+    Private Class CSnapshotView
+        Inherits UserControl
+        Implements MIDETRA.DTM.PrivateFunctions.IExternGUIControl
+
+        Public Snapshots As Integer
+
+        Public Sub New()
+            Me.Dock = DockStyle.Fill
+            Me.Controls.Add(New Label() With {.Text = "View"})
+        End Sub
+
+        Public ReadOnly Property PerformResize() As Boolean Implements MIDETRA.DTM.PrivateFunctions.IExternGUIControl.PerformResize
+            Get
+                Return True
+            End Get
+        End Property
+
+        Public Function GetSnapshotBitmap() As Bitmap Implements MIDETRA.DTM.PrivateFunctions.IExternGUIControl.GetSnapshotBitmap
+            Snapshots += 1
+            Dim lBitmap As New Bitmap(40, 30)
+            Using g As Graphics = Graphics.FromImage(lBitmap)
+                g.Clear(Color.Magenta)
+            End Using
+            Return lBitmap
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A click on ExportView, the message naming the file confirmed; gives the node's new file.
+    ''' </summary>
+    Private Shared Function ExportView(ByVal aHost As GuiTestHost, ByVal astrNode As String) As String
+        Dim lPath As String = aHost.Runtime.Environment.UserDataPath
+        Dim lBefore As String() = Directory.GetFiles(lPath, astrNode & "-*.png")
+        Dim lCloser As New Timer() With {.Interval = 50}
+        AddHandler lCloser.Tick, Sub()
+                                     For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                         If lForm IsNot aHost.Form Then lForm.Close()
+                                     Next
+                                 End Sub
+        lCloser.Start()
+        aHost.Click(ToolBarButtons.ExportView)
+        lCloser.Dispose()
+        Return Directory.GetFiles(lPath, astrNode & "-*.png").Except(lBefore).Single()
+    End Function
 
 End Class
