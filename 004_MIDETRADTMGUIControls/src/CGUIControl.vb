@@ -2234,6 +2234,7 @@ Public Class CGUIControl
         Me.DataExchange(
             New MIDETRA.DTM.GUI.Controls.OfflineParametersWarningArea.COfflineParametersWarningAreaEventData(
              MIDETRA.DTM.GUI.Controls.OfflineParametersWarningArea.COfflineParametersWarningAreaEventData.eId.UpdateWarningState), Nothing)
+        Return True
 
     End Function
 
@@ -2797,6 +2798,7 @@ Public Class CGUIControl
 
             StatusBar.Draw(g, New Point(0, maxHeight - state.Height))
         End Using
+        backBrush.Dispose()
 
         If bHasSnapshot Then
             Dim appAreaRect As Rectangle = ApplicationArea.Bounds()
@@ -2812,6 +2814,7 @@ Public Class CGUIControl
                 Dim parameterAreaY = identAreaRect.Height + ToolBar.Bounds.Height + 2 'for ident and toolbar area offsets and boarder
                 g.DrawImage(snapshot, New Point(parameterAreaX, parameterAreaY)) ' draw application area to background - app area scroll panel 
             End Using
+            snapshot.Dispose()
         End If
 
 
@@ -2822,6 +2825,7 @@ Public Class CGUIControl
         End If
 
         SaveBitmap(background)
+        background.Dispose()
     End Sub
 
 
@@ -2861,21 +2865,22 @@ Public Class CGUIControl
     ''' <param name="defaultFileName">String to create image file name before user selection</param>
     ''' <returns>Image full path file name if user press Ok, Nothing otherwise</returns>
     Private Function SaveBitmap(bitmap As Bitmap, defaultFileName As String) As String
-        Dim saveFileDialog1 As New SaveFileDialog()
+        Using saveFileDialog1 As New SaveFileDialog()
 
-        ' The language text must be a valid filter string such as "PNG|*.png", because an
-        ' invalid one makes the Filter assignment throw. The file is PNG whatever extension is
-        ' chosen.
-        saveFileDialog1.Filter = Me.m_GUIDataServer.GetLanguageText(ResKeyPrintImageFormat)
-        saveFileDialog1.RestoreDirectory = True
+            ' The language text must be a valid filter string such as "PNG|*.png", because an
+            ' invalid one makes the Filter assignment throw. The file is PNG whatever extension is
+            ' chosen.
+            saveFileDialog1.Filter = Me.m_GUIDataServer.GetLanguageText(ResKeyPrintImageFormat)
+            saveFileDialog1.RestoreDirectory = True
 
-        saveFileDialog1.InitialDirectory = IO.Path.GetDirectoryName(defaultFileName)
-        saveFileDialog1.FileName = IO.Path.GetFileName(defaultFileName)
+            saveFileDialog1.InitialDirectory = IO.Path.GetDirectoryName(defaultFileName)
+            saveFileDialog1.FileName = IO.Path.GetFileName(defaultFileName)
 
-        If saveFileDialog1.ShowDialog() = DialogResult.OK Then
-            bitmap.Save(saveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
-            Return saveFileDialog1.FileName
-        End If
+            If saveFileDialog1.ShowDialog() = DialogResult.OK Then
+                bitmap.Save(saveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
+                Return saveFileDialog1.FileName
+            End If
+        End Using
         Return Nothing
     End Function
 
@@ -2975,6 +2980,7 @@ Public Class CGUIControl
         End Using
 
         SaveBitmap(background)
+        background.Dispose()
     End Sub
 
     ' Support snapshot and Printing and export view

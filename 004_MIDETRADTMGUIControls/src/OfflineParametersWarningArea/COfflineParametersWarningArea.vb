@@ -154,8 +154,9 @@ Public Class COfflineParametersWarningArea
   End Sub
 
   Private Sub PaintControl(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-    Dim myPen As New Pen(BorderColor, 1)
-    e.Graphics.DrawLine(myPen, New Point(MyBase.Left, 0), New Point(MyBase.Width, 0))
+    Using myPen As New Pen(BorderColor, 1)
+      e.Graphics.DrawLine(myPen, New Point(0, 0), New Point(MyBase.Width, 0))
+    End Using
   End Sub
 
   ''' <summary>
