@@ -34,6 +34,12 @@ namespace NE107Tests
 			// only the bits of existing events change
 			Assert.Equal("f2000080", info.UpdateGroupMask(4, "F1000080"));
 			Assert.Equal(0x02000000u, info.GetGroupMask(4));
+
+			// a mapping that leaves group 1 in no category: raised with group 4, it sorts after it
+			Assert.True(info.SetMapping("10" + "00" + "0000" + "02" + new string('0', 54), true));
+			System.Collections.ArrayList raisedIndices;
+			Assert.True(info.ExtractRaisedGroupIndices("12000000", out raisedIndices));
+			Assert.Equal(new ulong[] { 4, 1 }, raisedIndices.Cast<ulong>());
 		}
 	}
 }

@@ -159,6 +159,13 @@ namespace NE107Tests
 			Assert.Equal(new ulong[] { 2 }, RaisedCategories(comm.Info));
 			Assert.Equal("3.25", comm.Value.val);
 			Assert.Equal("bar", comm.Value.unit);
+
+			// a device in classic status mode: the first read evaluates the condensed mapping it requested
+			Set(comm.Device, "StatusMode", "0", "MappingClassic", "004" + new string('0', 29));
+			comm.Read();
+
+			Assert.Equal(new[] { StatusState.OFFLINE, StatusState.UPDATED, StatusState.OFFLINE, StatusState.UPDATED }, comm.States.ToArray());
+			Assert.Equal(new ulong[] { 2 }, RaisedCategories(comm.Info));
 		}
 
 		[Fact]

@@ -122,13 +122,13 @@ namespace NE107Communication
 				// read NE107-Condensed-Mapping or Extended Diagnosis Information, NE107-Group-Status
 				case RP_DETAILED_STATUS:
 
+					// convert mapping to GDC (like any other family): the mapping this read requested
+					string expectedMapping = ConversionProfibus.ConvertMapping2GDC(
+						classicStatusMode ? FunctionArguments[PIDX_MAPPING_CLASSIC].Value : FunctionArguments[PIDX_MAPPING_CONDENSED].Value);
+
 					// Status mode 0 selects the classic mapping; the next read then requests that
 					// mapping too.
 					classicStatusMode = FunctionArguments[PIDX_STATUSMODE].IntValue == 0;
-
-					// convert mapping to GDC (like any other family)
-					string expectedMapping = ConversionProfibus.ConvertMapping2GDC(
-						classicStatusMode ? FunctionArguments[PIDX_MAPPING_CLASSIC].Value : FunctionArguments[PIDX_MAPPING_CONDENSED].Value);
 
 					// transform the casted operation to their mores specific caller type, this is required
 					// because the type of the object is not sufficient to distinguish them

@@ -1113,7 +1113,7 @@ namespace NE107Info
         /// <summary>
         /// Null groups sort last. Otherwise the higher ID of the highest-priority category comes
         /// first, and on a tie the higher group ID comes first. A group that overlaps no category
-        /// makes priorityEventX or priorityEventY null here.
+        /// sorts after the groups that do.
         /// </summary>
         private class GroupPriorityComparer_Obj : System.Collections.IComparer
         {
@@ -1144,6 +1144,9 @@ namespace NE107Info
 
                 Category priorityEventX = m_statusInfo.GetHighestPriorityCategory( eventGroupX.ID );
                 Category priorityEventY = m_statusInfo.GetHighestPriorityCategory( eventGroupY.ID );
+                if ( priorityEventX == null || priorityEventY == null ) {
+                    return ( priorityEventX == null ? 1 : 0 ) - ( priorityEventY == null ? 1 : 0 );
+                }
 
                 if ( priorityEventX.ID < priorityEventY.ID ) { 
                     return 1; 
