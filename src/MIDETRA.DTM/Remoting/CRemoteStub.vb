@@ -7,7 +7,7 @@ Namespace Remoting
         Inherits MarshalByRefObject
 
         ''' <summary>
-        ''' Nothing reads it; it stays because CRemoteObserver (003) overrides it.
+        ''' Nothing reads it; it stays because CRemoteObserver (Presentation.Remoting) overrides it.
         ''' </summary>
         Public Overridable ReadOnly Property DispatchInterface() As Object
             Get
