@@ -586,8 +586,8 @@ Public Class CGUIControl
                 End Try
             End If
             If lConfEntries.ContainsKey("DTM_INFO_FUNCTION") Then
-                Dim m_dtmInfoFunctionNode As Object = lConfEntries("DTM_INFO_FUNCTION")
-                Me.m_DtmInfoFunction = m_dtmInfoFunctionNode.ToString()
+                Dim lDtmInfoFunctionNode As Object = lConfEntries("DTM_INFO_FUNCTION")
+                Me.m_DtmInfoFunction = lDtmInfoFunctionNode.ToString()
             End If
         End If
     End Sub
@@ -1079,10 +1079,10 @@ Public Class CGUIControl
         ' The id is split at its first dot. "F1.T7", built by ReadWriteGroupParameter from
         ' InvokeId "F1" and token "T7", sends token "T7" and the success flag to the
         ' application area. An id without a dot produces no such trace event.
-        Dim iLastPointIndex As Integer = astrCommRequestedByGuiId.IndexOf("."c)
-        If iLastPointIndex >= 0 Then
-            Dim strToken As String = astrCommRequestedByGuiId.Substring(iLastPointIndex + 1)
-            astrCommRequestedByGuiId = astrCommRequestedByGuiId.Substring(0, iLastPointIndex)
+        Dim iFirstPointIndex As Integer = astrCommRequestedByGuiId.IndexOf("."c)
+        If iFirstPointIndex >= 0 Then
+            Dim strToken As String = astrCommRequestedByGuiId.Substring(iFirstPointIndex + 1)
+            astrCommRequestedByGuiId = astrCommRequestedByGuiId.Substring(0, iFirstPointIndex)
             Dim lApplEventData As New MIDETRA.DTM.GUI.Controls.ApplicationArea.CApplAreaEventData(
                 MIDETRA.DTM.GUI.Controls.ApplicationArea.CApplAreaEventData.eId.SetProcessMsgBoxTrace, strToken, abSuccess)
             Me.DataExchange(lApplEventData, Nothing)
@@ -1531,8 +1531,8 @@ Public Class CGUIControl
         Select Case aEventData.EventId
             Case CGUIEventData.eId.AfterGUISelectedNode 'from dtmNavigationArea
                 Dim lData As Controls.NavigationArea.CNavigationAreaEventData = DirectCast(aEventData, Controls.NavigationArea.CNavigationAreaEventData)
-                Dim lWasCyclicRedreshButtonPressed As Boolean = Me.ToolBar.Buttons(ToolBarButtons.CyclicRefresh.ToString()).Pushed
-                If lWasCyclicRedreshButtonPressed Then
+                Dim lWasCyclicRefreshButtonPressed As Boolean = Me.ToolBar.Buttons(ToolBarButtons.CyclicRefresh.ToString()).Pushed
+                If lWasCyclicRefreshButtonPressed Then
                     'The directory is displayed in a different state
                     Dim lCyclicRefreshId As String = Me.GetCyclicRefreshIdOfDir(Me.m_SelectedNavigationNode.Key)
                     If Me.m_CyclicRefreshIds.ContainsKey(lCyclicRefreshId) Then
@@ -1552,7 +1552,7 @@ Public Class CGUIControl
                     lResult = CGUIEventData.eResult.DidNotExecute
                 Else
                     RaiseEvent NavigationAreaAfterSelected(lData.SelectedNodeIndex())
-                    If lWasCyclicRedreshButtonPressed Then
+                    If lWasCyclicRefreshButtonPressed Then
                         ' The restart happens 1000 ms later in
                         ' m_ReStartCyclicRefreshTimer_Tick. That handler reads
                         ' m_SelectedNavigationNode at tick time, so with KEEP_CYCLING it
@@ -2617,10 +2617,10 @@ Public Class CGUIControl
     ''' <returns>Bitmap if presents</returns>
     Private Function GetSnapshot(currentCtrl As Control) As Bitmap
         For Each Ctrl As Control In currentCtrl.Controls
-            Dim snapshoot = GetSnapshot(Ctrl)
+            Dim snapshot = GetSnapshot(Ctrl)
 
-            If Ctrl.Visible AndAlso snapshoot IsNot Nothing Then
-                Return snapshoot
+            If Ctrl.Visible AndAlso snapshot IsNot Nothing Then
+                Return snapshot
             End If
 
             If currentCtrl.Visible AndAlso TypeOf currentCtrl Is IExternGUIControl AndAlso DirectCast(currentCtrl, IExternGUIControl).PerformResize Then
@@ -2695,26 +2695,26 @@ Public Class CGUIControl
 
 
         Dim communaltableLayoutPanel As ApplicationArea.CApplPanel = Nothing
-        Dim parameterPanel As Size
+        Dim parameterPanelSize As Size
 
         For Each cont As Control In ApplicationArea.Controls
             If TypeOf cont Is ApplicationArea.CApplPanel Then
                 communaltableLayoutPanel = CType(cont, ApplicationArea.CApplPanel)
-                parameterPanel = communaltableLayoutPanel.PreferredSize
-                If bHasSnapshot Then parameterPanel = New Size(snapshot.Width, snapshot.Height)
+                parameterPanelSize = communaltableLayoutPanel.PreferredSize
+                If bHasSnapshot Then parameterPanelSize = New Size(snapshot.Width, snapshot.Height)
 
-                If parameterPanel.Width > communaltableLayoutPanel.Bounds.Width Then
+                If parameterPanelSize.Width > communaltableLayoutPanel.Bounds.Width Then
                     ' resize the application area panel to the actual width of the subcomponents
-                    Me.Width = Me.Width + (parameterPanel.Width - communaltableLayoutPanel.Bounds.Width)
-                    communaltableLayoutPanel.Width = parameterPanel.Width
+                    Me.Width = Me.Width + (parameterPanelSize.Width - communaltableLayoutPanel.Bounds.Width)
+                    communaltableLayoutPanel.Width = parameterPanelSize.Width
                 End If
 
-                parameterPanel = communaltableLayoutPanel.PreferredSize
-                If bHasSnapshot Then parameterPanel = New Size(snapshot.Width, snapshot.Height)
-                If parameterPanel.Height > communaltableLayoutPanel.Bounds.Height Then
+                parameterPanelSize = communaltableLayoutPanel.PreferredSize
+                If bHasSnapshot Then parameterPanelSize = New Size(snapshot.Width, snapshot.Height)
+                If parameterPanelSize.Height > communaltableLayoutPanel.Bounds.Height Then
                     ' resize the application area panel to the actual height of the subcomponents
-                    Me.Height = Me.Height + (parameterPanel.Height - communaltableLayoutPanel.Bounds.Height)
-                    communaltableLayoutPanel.Height = parameterPanel.Height
+                    Me.Height = Me.Height + (parameterPanelSize.Height - communaltableLayoutPanel.Bounds.Height)
+                    communaltableLayoutPanel.Height = parameterPanelSize.Height
                 End If
 
             End If
@@ -2787,16 +2787,16 @@ Public Class CGUIControl
 
         Dim backBrush As Brush = New SolidBrush(effectiveStatusBarBackColor)
 
-        Dim state As Rectangle = StatusBar.Bounds
+        Dim statusBarRect As Rectangle = StatusBar.Bounds
         'Graphic coordidate system starts from top to bottom
         'So point(0,0) point out the top-right corner of the rectangle next points expands it to right and bottom side
         Using g As Graphics = Graphics.FromImage(background)
 
             ' With a 22-pixel status bar and maxHeight 600, the fill covers y 580 to 600 and
             ' the bar is drawn from y 578.
-            g.FillRectangle(backBrush, New Rectangle(New Point(0, maxHeight - state.Height + 2), New Size(maxWidth, state.Height - 2)))
+            g.FillRectangle(backBrush, New Rectangle(New Point(0, maxHeight - statusBarRect.Height + 2), New Size(maxWidth, statusBarRect.Height - 2)))
 
-            StatusBar.Draw(g, New Point(0, maxHeight - state.Height))
+            StatusBar.Draw(g, New Point(0, maxHeight - statusBarRect.Height))
         End Using
         backBrush.Dispose()
 
@@ -3158,10 +3158,10 @@ Public Class CGUIControl
 
         If actualSize.Width > requiredSize.Width Then
             'Some text not visible
-            Dim diplaybleWidth As Integer = CInt(requiredSize.Width / (actualFont.Size - 1.0F))
+            Dim displayableWidth As Integer = CInt(requiredSize.Width / (actualFont.Size - 1.0F))
 
-            If text.Length >= diplaybleWidth Then
-                result = text.Substring(0, diplaybleWidth)
+            If text.Length >= displayableWidth Then
+                result = text.Substring(0, displayableWidth)
             End If
         End If
 
