@@ -421,9 +421,9 @@ Public Class CGUIControl
     Private Function GetMyAssemblyTitle() As String
         Dim lRetValue As String
         Try
-            lRetValue = CType(CType(System.Attribute.GetCustomAttribute _
+            lRetValue = CType(System.Attribute.GetCustomAttribute _
                 (System.Reflection.Assembly.GetExecutingAssembly(), GetType(System.Reflection.AssemblyTitleAttribute)) _
-                , System.Reflection.AssemblyTitleAttribute).Title, String)
+                , System.Reflection.AssemblyTitleAttribute).Title
         Catch ex As Exception
             'default: name of the assembly
             lRetValue = Me.GetType().Assembly.GetName().Name
@@ -3034,7 +3034,7 @@ Public Class CGUIControl
             ' disabled. A disabled TextBox keeps the label's default back colour.
             If TypeOf processedControl Is System.Windows.Forms.ComboBox AndAlso DirectCast(processedControl, System.Windows.Forms.ComboBox).DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList Then
                 backValueLabel.BackColor = ComboBoxNotEditableColor
-                If Not DirectCast(processedControl, System.Windows.Forms.ComboBox).Enabled Then backValueLabel.BackColor = ComboBoxDisabledColor
+                If Not processedControl.Enabled Then backValueLabel.BackColor = ComboBoxDisabledColor
 
             ElseIf TypeOf processedControl Is System.Windows.Forms.NumericUpDown Then
                 backValueLabel.BackColor = SystemColors.Window
