@@ -156,7 +156,6 @@ Public Class CGUIControl
 
     Private Sub InitializeToolBar()
         'Toolbar already initialized
-        Dim tb As MIDETRA.DTM.GUI.Controls.ToolBar.CToolBar = ToolBar
     End Sub
 
 
@@ -185,7 +184,6 @@ Public Class CGUIControl
     End Sub
 
     Private Sub InitializeOfflineParametersWarningArea()
-        Dim obj As MIDETRA.DTM.GUI.Controls.OfflineParametersWarningArea.COfflineParametersWarningArea = OfflineParametersWarningArea
     End Sub
 
     Private Sub InitializeNavigationArea()
@@ -556,8 +554,7 @@ Public Class CGUIControl
                     (System.Enum.GetName(GetType(TableNames), TableNames.eMain), False)
         If lConfEntries IsNot Nothing AndAlso lConfEntries.Count > 0 Then
             'Set errors
-            Dim lServerMirror As IGUIMirror = aDataServer.Mirror
-            Me.SetConfiguration(lConfEntries, lServerMirror.Environment.ApplicationPath)
+            Me.SetConfiguration(lConfEntries, aDataServer.Mirror.Environment.ApplicationPath)
         End If
 
     End Sub
@@ -1110,15 +1107,13 @@ Public Class CGUIControl
         ' and a button left pushed keeps every online auto action blocked.
         Dim bOk As Boolean = (Me.DataExchange(lToolBarEventData, Nothing) = CGUIEventData.eResult.CanExecuted)
 
-        Dim bOk2 As Boolean = True
-
         ' CheckExitGUIControlsAfterCommFinished returns False, so the auto action is evaluated
         ' after every read or write completion.
         If Not CheckExitGUIControlsAfterCommFinished() Then
             Me.ExecOnlineAutoAction()
         End If
 
-        Return bOk And bOk2
+        Return bOk
 
     End Function
 
