@@ -89,7 +89,7 @@ Public Class COfflineParametersWarningArea
   Private Sub SetConfiguration(ByVal configurationEntries As Hashtable, ByVal applicationPath As String)
     For Each strKey As String In configurationEntries.Keys
       Dim confEntry As String = configurationEntries.Item(strKey).ToString().Trim()
-      Dim propertieCorrectlySet As Boolean = False
+      Dim propertyCorrectlySet As Boolean = False
       Dim unknownProperty As Boolean = False
 
       Select Case strKey
@@ -101,7 +101,7 @@ Public Class COfflineParametersWarningArea
             Continue For
           End If
           Me.BackColor = Color
-          propertieCorrectlySet = True
+          propertyCorrectlySet = True
 
         Case "FORECOLOR"
           Dim Color As Color = CGUIHelpers.ColorFromConfiguration(confEntry)
@@ -109,7 +109,7 @@ Public Class COfflineParametersWarningArea
             Continue For
           End If
           Me.ForeColor = Color
-          propertieCorrectlySet = True
+          propertyCorrectlySet = True
 
         Case "ICON_GENERAL_CLOSE"
           Dim img As System.Drawing.Image = CGUIHelpers.GetConfiguredImage(confEntry, applicationPath)
@@ -118,7 +118,7 @@ Public Class COfflineParametersWarningArea
           End If
           ' The result decides whether an invalid-format error is reported, but the button is
           ' restyled with the image either way.
-          propertieCorrectlySet = m_ImageListComps.ReplaceSourceImage(ParameterSource.EEM, img)
+          propertyCorrectlySet = m_ImageListComps.ReplaceSourceImage(ParameterSource.EEM, img)
           CloseAreaButton.FlatStyle = FlatStyle.Flat
           CloseAreaButton.FlatAppearance.BorderSize = 0
           CloseAreaButton.BackColor = System.Drawing.Color.Transparent
@@ -131,7 +131,7 @@ Public Class COfflineParametersWarningArea
 
       ' Unknown keys are reported as warnings. Known keys that were not set are reported as
       ' errors.
-      If propertieCorrectlySet = False Then
+      If propertyCorrectlySet = False Then
         Dim controlName As String = System.Enum.GetName(GetType(TableNames), TableNames.CustomizationFiles)
         If unknownProperty Then
           ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Text(CGUIMessages.Keys.CustomizationInvalid), controlName, strKey), MethodBase.GetCurrentMethod, ITracer.RTSeverity.eWarning), Me) ' invalid property
