@@ -132,11 +132,11 @@ Public Class COfflineParametersWarningArea
       ' Unknown keys are reported as warnings. Known keys that were not set are reported as
       ' errors.
       If propertyCorrectlySet = False Then
-        Dim controlName As String = System.Enum.GetName(GetType(TableNames), TableNames.CustomizationFiles)
+        Dim tableName As String = System.Enum.GetName(GetType(TableNames), TableNames.CustomizationFiles)
         If unknownProperty Then
-          ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Text(CGUIMessages.Keys.CustomizationInvalid), controlName, strKey), MethodBase.GetCurrentMethod, ITracer.RTSeverity.eWarning), Me) ' invalid property
+          ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Text(CGUIMessages.Keys.CustomizationInvalid), tableName, strKey), MethodBase.GetCurrentMethod, ITracer.RTSeverity.eWarning), Me) ' invalid property
         Else
-          ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Text(CGUIMessages.Keys.CustomizationInvalidFormat), controlName, strKey), MethodBase.GetCurrentMethod, ITracer.RTSeverity.eError), Me) 'Invalid value
+          ChangedGUI(New CGUIControlEventData(String.Format(CGUIMessages.Text(CGUIMessages.Keys.CustomizationInvalidFormat), tableName, strKey), MethodBase.GetCurrentMethod, ITracer.RTSeverity.eError), Me) 'Invalid value
         End If
       End If
     Next
