@@ -2,33 +2,33 @@ Namespace OfflineParametersWarningArea
 Partial Class COfflineParametersWarningArea
 
   Private Sub InitializeComponent()
-    Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+    Me.WarningLayoutPanel = New System.Windows.Forms.TableLayoutPanel()
     Me.ReadParametersLinkLabel = New System.Windows.Forms.LinkLabel()
     Me.CloseAreaButton = New System.Windows.Forms.Button()
     Me.ParametersNotReadMessageLabel = New System.Windows.Forms.Label()
-    Me.TableLayoutPanel1.SuspendLayout()
+    Me.WarningLayoutPanel.SuspendLayout()
     Me.SuspendLayout()
     '
-    'TableLayoutPanel1
+    'WarningLayoutPanel
     '
-    Me.TableLayoutPanel1.AutoSize = True
-    Me.TableLayoutPanel1.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-    Me.TableLayoutPanel1.BackColor = System.Drawing.Color.Transparent
-    Me.TableLayoutPanel1.ColumnCount = 3
-    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-    Me.TableLayoutPanel1.Controls.Add(Me.ReadParametersLinkLabel, 1, 0)
-    Me.TableLayoutPanel1.Controls.Add(Me.CloseAreaButton, 2, 0)
-    Me.TableLayoutPanel1.Controls.Add(Me.ParametersNotReadMessageLabel, 0, 0)
-    Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
-    Me.TableLayoutPanel1.Location = New System.Drawing.Point(12, 6)
-    Me.TableLayoutPanel1.Margin = New System.Windows.Forms.Padding(0)
-    Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
-    Me.TableLayoutPanel1.RowCount = 1
-    Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle())
-    Me.TableLayoutPanel1.Size = New System.Drawing.Size(526, 23)
-    Me.TableLayoutPanel1.TabIndex = 4
+    Me.WarningLayoutPanel.AutoSize = True
+    Me.WarningLayoutPanel.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+    Me.WarningLayoutPanel.BackColor = System.Drawing.Color.Transparent
+    Me.WarningLayoutPanel.ColumnCount = 3
+    Me.WarningLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
+    Me.WarningLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
+    Me.WarningLayoutPanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+    Me.WarningLayoutPanel.Controls.Add(Me.ReadParametersLinkLabel, 1, 0)
+    Me.WarningLayoutPanel.Controls.Add(Me.CloseAreaButton, 2, 0)
+    Me.WarningLayoutPanel.Controls.Add(Me.ParametersNotReadMessageLabel, 0, 0)
+    Me.WarningLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill
+    Me.WarningLayoutPanel.Location = New System.Drawing.Point(12, 6)
+    Me.WarningLayoutPanel.Margin = New System.Windows.Forms.Padding(0)
+    Me.WarningLayoutPanel.Name = "WarningLayoutPanel"
+    Me.WarningLayoutPanel.RowCount = 1
+    Me.WarningLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle())
+    Me.WarningLayoutPanel.Size = New System.Drawing.Size(526, 23)
+    Me.WarningLayoutPanel.TabIndex = 4
     '
     'ReadParametersLinkLabel
     '
@@ -76,18 +76,18 @@ Partial Class COfflineParametersWarningArea
     Me.AutoSize = True
     Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
     Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(249, Byte), Integer), CType(CType(213, Byte), Integer))
-    Me.Controls.Add(Me.TableLayoutPanel1)
+    Me.Controls.Add(Me.WarningLayoutPanel)
     Me.Margin = New System.Windows.Forms.Padding(0)
     Me.Name = "COfflineParametersWarningArea"
     Me.Padding = New System.Windows.Forms.Padding(12, 6, 12, 6)
     Me.Size = New System.Drawing.Size(550, 35)
-    Me.TableLayoutPanel1.ResumeLayout(False)
-    Me.TableLayoutPanel1.PerformLayout()
+    Me.WarningLayoutPanel.ResumeLayout(False)
+    Me.WarningLayoutPanel.PerformLayout()
     Me.ResumeLayout(False)
     Me.PerformLayout()
 
   End Sub
-  Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+  Friend WithEvents WarningLayoutPanel As System.Windows.Forms.TableLayoutPanel
   Friend WithEvents ReadParametersLinkLabel As System.Windows.Forms.LinkLabel
   Friend WithEvents ParametersNotReadMessageLabel As System.Windows.Forms.Label
   Friend WithEvents CloseAreaButton As System.Windows.Forms.Button
