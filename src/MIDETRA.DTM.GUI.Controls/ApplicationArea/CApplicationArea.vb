@@ -76,8 +76,7 @@ Namespace ApplicationArea
       UpdateGUI = CGUIEventData.eResult.Completed
       Select Case aEventData.EventId
         Case CApplAreaEventData.eId.SetApplicationData
-          Dim lData As CApplAreaEventData = DirectCast(aEventData, CApplAreaEventData)
-          m_ApplicationData = lData.ApplicationData
+          m_ApplicationData = DirectCast(aEventData, CApplAreaEventData).ApplicationData
         Case CNavigationAreaEventData.eId.AfterGUISelectedNode
           m_Node = DirectCast(aEventData, CNavigationAreaEventData).NavigationNode
           Me.ShowNode()

@@ -48,8 +48,7 @@ Namespace NavigationArea
       UpdateGUI = CGUIEventData.eResult.Completed
       Select Case aEventData.EventId
         Case CNavigationAreaEventData.eId.SetNavigationConfig
-          Dim lData As CNavigationAreaEventData = DirectCast(aEventData, CNavigationAreaEventData)
-          m_RootNode = lData.NavigationNode
+          m_RootNode = DirectCast(aEventData, CNavigationAreaEventData).NavigationNode
           Me.FillTree()
         Case CNavigationAreaEventData.eId.UpdateSelectedNode
           UpdateGUI = Me.SelectNode(DirectCast(aEventData, CNavigationAreaEventData).NavigationNode)
