@@ -618,20 +618,20 @@ namespace NE107Communication
 				case RP_SIL_MODE:
 					if (m_readSILCapabilityAndSILMode)
 					{
-						List<IFunctionArgument> paramerOfInterest = new List<IFunctionArgument>();
+						List<IFunctionArgument> parametersOfInterest = new List<IFunctionArgument>();
 						// in case SIL parameter indices are out of bounds we just ignore them for compatibility reasons
 						if (PIDX_SIL_MODE >= 0 && PIDX_SIL_MODE < FunctionArguments.Length && FunctionArguments[PIDX_SIL_MODE] != null)
 						{
-							paramerOfInterest.Add(FunctionArguments[PIDX_SIL_MODE]);
+							parametersOfInterest.Add(FunctionArguments[PIDX_SIL_MODE]);
 						}
 						if (PIDX_SIL_CAPABILITY >= 0 && PIDX_SIL_CAPABILITY < FunctionArguments.Length && FunctionArguments[PIDX_SIL_CAPABILITY] != null)
 						{
-							paramerOfInterest.Add(FunctionArguments[PIDX_SIL_CAPABILITY]);
+							parametersOfInterest.Add(FunctionArguments[PIDX_SIL_CAPABILITY]);
 						}
 
-						if (paramerOfInterest.Count > 0)
+						if (parametersOfInterest.Count > 0)
 						{
-							commControl.ReadRequest(paramerOfInterest.ToArray());
+							commControl.ReadRequest(parametersOfInterest.ToArray());
 						}
 						else
 						{

@@ -41,7 +41,7 @@ namespace NE107Communication
         protected override SILStatus GetSILStatus()
 		{
             int silMode = 0;
-            bool hasSIlCapability = false;
+            bool hasSILCapability = false;
 
 			if (m_readSILCapabilityAndSILMode)
 			{
@@ -53,11 +53,11 @@ namespace NE107Communication
 				{
 					// Only the value 1 counts as SIL capable; the mode is cast to SILMode without
 					// a range check.
-					hasSIlCapability = FunctionArguments[PIDX_SIL_CAPABILITY].IntValue == 1;
+					hasSILCapability = FunctionArguments[PIDX_SIL_CAPABILITY].IntValue == 1;
 				}
 			}
 			
-			return new SILStatus() { HasSILCapability = hasSIlCapability, DeviceSilMode = (SILStatus.SILMode) silMode };
+			return new SILStatus() { HasSILCapability = hasSILCapability, DeviceSilMode = (SILStatus.SILMode) silMode };
 		}
 	}
 }

@@ -425,24 +425,24 @@ namespace NE107Controls
             // The measured value is shown when the device is OK. Otherwise it is shown only when
             // the state info rates it as meaningful for the top category. With no measured value
             // info it is never shown.
-            bool mvMagingfull = false;
+            bool mvMeaningful = false;
             if (a_measValueInfo != null)
             {
                 if (deviceOK == true)
                 {
-                    mvMagingfull = true;
+                    mvMeaningful = true;
                 }
                 else if (raisedGroups.Count > 0)
                 {
                     EventGroup eventGroup = (EventGroup)raisedGroups[0];
                     Category category = a_statusInfo.GetHighestPriorityCategory(eventGroup.ID);
-                    mvMagingfull = a_statusInfo.MeasurementValueMeaningful(category.ID);
+                    mvMeaningful = a_statusInfo.MeasurementValueMeaningful(category.ID);
                 }
             }
 
             // A non-empty text means an earlier step already used the line, for example the
             // reading text or the single space. In that case the value is not written.
-            if (showStatus && mvMagingfull && (m_measurementValueLabel.Text == ""))
+            if (showStatus && mvMeaningful && (m_measurementValueLabel.Text == ""))
             {
                 // This builds the text as "name: value unit", for example "Level: 2.5 m".
                 m_measurementValueLabel.Text = a_measValueInfo.name + ": "
