@@ -701,7 +701,7 @@ namespace NE107Communication
 
 				// read NE107-Condensed-Mapping in case of HART, Condesed-Diagnosis-Information in FF interface
 				case RP_MAPPING_AND_GROUP_STATUS:
-					bool knewSupportedFrameMessage = true;
+					bool readSucceeded = true;
 
 					string expectedMapping = ConvertMappingToGDC(FunctionArguments[PIDX_MAPPING].Value);
 
@@ -712,15 +712,15 @@ namespace NE107Communication
 						// analyze diagnosis mapping, get meaningful information from it
 						if (!m_statusInfo.ExtractRaisedGroupIndices(FunctionArguments[PIDX_GRP_STAT].Value, out m_raisedGroupIndices))
 						{
-							knewSupportedFrameMessage = false;
+							readSucceeded = false;
 						}
 					}
 					else
 					{
-						knewSupportedFrameMessage = false;
+						readSucceeded = false;
 					}
 
-					if (knewSupportedFrameMessage)
+					if (readSucceeded)
 					{
 						m_readPhase = RP_DETAILED_STATUS;
 					}

@@ -34,7 +34,7 @@ namespace NE107Communication
 
 		#region publics
 
-		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILMode)
+		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILCapabilityAndSILMode)
 		{
 			// device parameter indices as defined in script of DTM (FF)
 
@@ -67,7 +67,7 @@ namespace NE107Communication
 
 			// Indices must be set before the base call, which reads PIDX_SUP_FRM_MSG and the
 			// display-value slots.
-			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readDeviceInfo, readSILMode);
+			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readDeviceInfo, readSILCapabilityAndSILMode);
 		}
 
 		public override void StartNextPhase()
@@ -149,19 +149,19 @@ namespace NE107Communication
 
 					// Category and mask values are parsed as decimal; a value above uint range is
 					// truncated by the cast.
-					uint failureCategory = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_FAIL].Value, 10);
-					uint outOfSpecCategory = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_OFF].Value, 10);
-					uint maintenanceCategory = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_MAINT].Value, 10);
-					uint checkCategory = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_CHECK].Value, 10);
+					uint failureMap = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_FAIL].Value, 10);
+					uint outOfSpecMap = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_OFF].Value, 10);
+					uint maintenanceMap = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_MAINT].Value, 10);
+					uint checkMap = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MAP_CHECK].Value, 10);
 
 					uint failureMask = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MASK_FAIL].Value, 10);
 					uint outOfSpecMask = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MASK_OFF].Value, 10);
 					uint maintenanceMask = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MASK_MAINT].Value, 10);
 					uint checkMask = (uint)System.Convert.ToUInt64(FunctionArguments[PIDX_CAT_MASK_CHECK].Value, 10);
 					
-					string expectedMapping = ConversionFF.ConvertFFMapping2GDC(failureCategory, checkCategory, outOfSpecCategory, maintenanceCategory);
+					string expectedMapping = ConversionFF.ConvertFFMapping2GDC(failureMap, checkMap, outOfSpecMap, maintenanceMap);
 
-					bool knewSupportedFrameMessage = true;
+					bool readSucceeded = true;
 					if (m_statusInfo.SetMapping(expectedMapping, true))
 					{
 						// skip the next phase to detail phase
@@ -178,21 +178,21 @@ namespace NE107Communication
 							// the whole read fail.
 							if (!m_statusInfo.SetGroupStatus(grpId, grpStat))
 							{
-								knewSupportedFrameMessage = false;
+								readSucceeded = false;
 							}
 
 							if (!m_statusInfo.SetGroupMask(grpId, grpMask))
 							{
-								knewSupportedFrameMessage = false;
+								readSucceeded = false;
 							}
 						}
 					}
 					else
 					{
-						knewSupportedFrameMessage = false;
+						readSucceeded = false;
 					}
 
-					if (knewSupportedFrameMessage)
+					if (readSucceeded)
 					{
 						// measured value unit + value or skip to final phase
 						m_readPhase = MeasurementValueMeaningful() ? RP_UNIT_AND_VALUE : RP_FINISH;

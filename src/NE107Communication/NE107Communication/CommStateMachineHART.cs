@@ -8,9 +8,9 @@ namespace NE107Communication
 	// store and indiate particular parameters with detailed diagnosis information 
 	public class CommStateMachineHART : CommStateMachine
 	{
-		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILMode)
+		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILCapabilityAndSILMode)
 		{
-			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readDeviceInfo, readSILMode);
+			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readDeviceInfo, readSILCapabilityAndSILMode);
 		}
 
 		// NE107HART requires more work

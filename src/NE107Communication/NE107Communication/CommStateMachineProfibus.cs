@@ -33,7 +33,7 @@ namespace NE107Communication
 		// share information in DTMs about parameter usages. Please ask support for details.		 
 		// This function is called often, it may inlude table-level hash-like retriveal of 
 		// the PIDX-ish targeted device parameters or realize such static retrieval a different way.
-		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILMode)
+		public override void Initialize(ICommControl a_commControl, IFunctionArgument[] a_args, IAppEnvironment a_env, bool a_readMeasurementValue, bool a_readDeviceInfo, bool readSILCapabilityAndSILMode)
 		{
 			classicStatusMode = false;
 
@@ -59,7 +59,7 @@ namespace NE107Communication
 
 			// The measured-value flag is passed for the device-info flag as well, so device info
 			// follows the measured-value setting.
-			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readMeasurementValue, readSILMode);
+			base.Initialize(a_commControl, a_args, a_env, a_readMeasurementValue, a_readMeasurementValue, readSILCapabilityAndSILMode);
 		}
 
 		public override void StartNextPhase()
@@ -132,7 +132,7 @@ namespace NE107Communication
 
 					// transform the casted operation to their mores specific caller type, this is required
 					// because the type of the object is not sufficient to distinguish them
-					bool knewSupportedFrameMessage = true;
+					bool readSucceeded = true;
 					if (m_statusInfo.SetMapping(expectedMapping, true))
 					{
 						string completeStatus = FunctionArguments[PIDX_COMPLETE_STAT].Value;
@@ -156,19 +156,19 @@ namespace NE107Communication
 
 							if (!m_statusInfo.SetGroupStatus(grpId, grpStat))
 							{
-								knewSupportedFrameMessage = false;
+								readSucceeded = false;
 							}
 						}
 
 					}
 					else
 					{
-						knewSupportedFrameMessage = false;
+						readSucceeded = false;
 					}
 
 					// Unit and value arrived with the status, so the measured-value phase is
 					// skipped.
-					if (knewSupportedFrameMessage)
+					if (readSucceeded)
 					{
 						// thanks to that unit and value can be read in one operation
 						m_readPhase = RP_CALC_DEPENDS;
