@@ -249,14 +249,14 @@ namespace NE107Controls
 
             int i = 0;
             m_selectContextMenu = new ContextMenu();
-            List<IFunctionArgument> m_TableMVArgs = csm.MeasurementValues;
+            List<IFunctionArgument> measurementValueArgs = csm.MeasurementValues;
             MenuItem mi = m_selectContextMenu.MenuItems.Add(
                 Translator.Translate(m_translator, Constants.TEXTREF_IDENT_MEASUREMENT));
             // Tag -1 marks the disabled header item. m_selectPictureBox_Click starts its loop at
             // index 1, so this item is never checked or re-enabled.
             mi.Tag = -1;
             mi.Enabled = false;
-            foreach (IFunctionArgument meas in m_TableMVArgs)
+            foreach (IFunctionArgument meas in measurementValueArgs)
             {
                 mi = m_selectContextMenu.MenuItems.Add(meas.Name);
                 // Each Tag is the item's position in csm.MeasurementValues. contextItem_Click

@@ -127,24 +127,24 @@ namespace NE107Info
 
             IXRIRIO.TurboDataSet.CTurboDataSet ne107 = new IXRIRIO.TurboDataSet.CTurboDataSet();
 
-            IXRIRIO.TurboDataSet.CTurboDataTable categoryTable2 =
+            IXRIRIO.TurboDataSet.CTurboDataTable categoryTable =
                 new IXRIRIO.TurboDataSet.CTurboDataTable();
 
             ne107.readXml(filePath);
 
-            categoryTable2 = ne107.getTable(
+            categoryTable = ne107.getTable(
                 "NE107_CATEGORIES"
             );
 
-            int numCategories = categoryTable2.getRowCount();
+            int numCategories = categoryTable.getRowCount();
 
             for (int i = 0; i < numCategories; i++)
             {
                 string name;
 
-                UInt64 id = Convert.ToUInt64(categoryTable2.getItem("ID", i));
+                UInt64 id = Convert.ToUInt64(categoryTable.getItem("ID", i));
 
-                string tmpMaskBit = categoryTable2.getItem("MaskBit", i);
+                string tmpMaskBit = categoryTable.getItem("MaskBit", i);
 
                 UInt64 maskBit;
 
@@ -157,9 +157,9 @@ namespace NE107Info
                     maskBit = 0;
                 }
 
-                name = categoryTable2.getItem("Name", i);
+                name = categoryTable.getItem("Name", i);
 
-                string desc = categoryTable2.getItem("Description", i);
+                string desc = categoryTable.getItem("Description", i);
 
                 // Empty categories are not processed
                 if (name == "")
@@ -167,9 +167,9 @@ namespace NE107Info
                     continue;
                 }
 
-                string LetterSymbol = categoryTable2.getItem("LetterSymbol", i);
-                string iconFile = categoryTable2.getItem("IconFile", i);
-                string symbolFile = categoryTable2.getItem("SymbolFile", i);
+                string LetterSymbol = categoryTable.getItem("LetterSymbol", i);
+                string iconFile = categoryTable.getItem("IconFile", i);
+                string symbolFile = categoryTable.getItem("SymbolFile", i);
 
                 Category cat = new Category(LetterSymbol, name, desc, iconFile,
                      symbolFile, maskBit, id);
@@ -1142,16 +1142,16 @@ namespace NE107Info
                     return -1;
                 }
 
-                Category priorityEventX = m_statusInfo.GetHighestPriorityCategory( eventGroupX.ID );
-                Category priorityEventY = m_statusInfo.GetHighestPriorityCategory( eventGroupY.ID );
-                if ( priorityEventX == null || priorityEventY == null ) {
-                    return ( priorityEventX == null ? 1 : 0 ) - ( priorityEventY == null ? 1 : 0 );
+                Category priorityCategoryX = m_statusInfo.GetHighestPriorityCategory( eventGroupX.ID );
+                Category priorityCategoryY = m_statusInfo.GetHighestPriorityCategory( eventGroupY.ID );
+                if ( priorityCategoryX == null || priorityCategoryY == null ) {
+                    return ( priorityCategoryX == null ? 1 : 0 ) - ( priorityCategoryY == null ? 1 : 0 );
                 }
 
-                if ( priorityEventX.ID < priorityEventY.ID ) { 
+                if ( priorityCategoryX.ID < priorityCategoryY.ID ) { 
                     return 1; 
                 }
-                if ( priorityEventX.ID > priorityEventY.ID ) { 
+                if ( priorityCategoryX.ID > priorityCategoryY.ID ) { 
                     return -1;
                 }
                 if ( eventGroupX.ID < eventGroupY.ID ) {
