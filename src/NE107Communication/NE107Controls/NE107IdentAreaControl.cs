@@ -125,7 +125,7 @@ namespace NE107Controls
             // after the language id changes.
             ChangeTexts();
 
-            ((JALDETO.GUI.CJaldetoAuxPrivateGUI)this).SetLanguage(AppEnvironment.Language);
+            SetLanguage(AppEnvironment.Language);
         }
         #region members
         private void SetToolTip()

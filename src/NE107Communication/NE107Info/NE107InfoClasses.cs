@@ -208,12 +208,12 @@ namespace NE107Info
             );
             if (ne107GroupsTable == null)
             {
-                throw new Exception("Table "+"NE107_EVENT_GROUPS".ToString()+" is not present.");
+                throw new Exception("Table "+"NE107_EVENT_GROUPS"+" is not present.");
             }
             int numGroups = ne107GroupsTable.getRowCount();
             if (numGroups != 32)
             {
-                throw new Exception("Event group count in data model table " + "NE107_EVENT_GROUPS".ToString()
+                throw new Exception("Event group count in data model table " + "NE107_EVENT_GROUPS"
                     + " is " + numGroups.ToString()
                     + ", but should be " + 32.ToString()
                     + ".");
@@ -265,13 +265,13 @@ namespace NE107Info
                 );
                 if (ne107EventTable == null)
                 {
-                    throw new Exception("Table " + tableDetails.ToString() + " is not present.");
+                    throw new Exception("Table " + tableDetails + " is not present.");
                 }
 
                 int numEvents = ne107EventTable.getRowCount();
                 if (numEvents != 32)
                 {
-                    throw new Exception("Event count in datamodel table " + tableDetails.ToString()
+                    throw new Exception("Event count in datamodel table " + tableDetails
                         + " is " + numEvents.ToString()
                         + ", but should be " + 32.ToString()
                         + ".");
