@@ -48,12 +48,8 @@ namespace NE107Info
         /// </summary>
         int GetValueFromRawData(string rawDataString, int index)
         {
-            int i;
-
-            i = (int)Convert.ToUInt32(
+            return (int)Convert.ToUInt32(
                 "" + rawDataString[index * 2] + rawDataString[index * 2 + 1], 16);
-            
-            return i;
         }
 
 
