@@ -392,7 +392,7 @@ namespace NE107Controls
             {
                 EventGroup eventGroup = (EventGroup)raisedGroups[0];
                 Category category = a_statusInfo.GetHighestPriorityCategory(eventGroup.ID);
-                if (category.ID != 0)
+                if (category.ID != (ulong)FieldInstrumentCategories.PT_CATEGORY_OK)
                 {
                     deviceOK = false;
                     m_statusIcon.Image = Image.FromFile(System.IO.Path.Combine(
