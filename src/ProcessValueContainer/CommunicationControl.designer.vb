@@ -26,25 +26,25 @@ Partial Class CommunicationControl
         Me.NumericUpDownIntervalTimeInMinutes = New System.Windows.Forms.NumericUpDown()
         Me.LabelMinutes = New System.Windows.Forms.Label()
         Me.GroupBoxCommunicationInterval = New System.Windows.Forms.GroupBox()
-        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.PanelFastDataAquire = New System.Windows.Forms.Panel()
         Me.NumericUpDownIntervalTimeInSeconds = New System.Windows.Forms.NumericUpDown()
         Me.LabelSeconds = New System.Windows.Forms.Label()
         Me.PanelCommunicationControl = New System.Windows.Forms.Panel()
         Me.GroupBoxCommunicationInterrupt = New System.Windows.Forms.GroupBox()
-        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.PanelCommunicationRetries = New System.Windows.Forms.Panel()
         Me.LabelCommunicationRetries = New System.Windows.Forms.Label()
-        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.PanelInfiniteRetries = New System.Windows.Forms.Panel()
         Me.CheckBoxInfiniteRetries = New System.Windows.Forms.CheckBox()
-        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
-        Me.Label2 = New System.Windows.Forms.Label()
+        Me.NumericUpDownCommunicationRetries = New System.Windows.Forms.NumericUpDown()
+        Me.LabelRightSpacer = New System.Windows.Forms.Label()
         CType(Me.NumericUpDownIntervalTimeInMinutes, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBoxCommunicationInterval.SuspendLayout()
-        Me.Panel2.SuspendLayout()
+        Me.PanelFastDataAquire.SuspendLayout()
         CType(Me.NumericUpDownIntervalTimeInSeconds, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBoxCommunicationInterrupt.SuspendLayout()
-        Me.Panel3.SuspendLayout()
-        Me.Panel1.SuspendLayout()
-        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.PanelCommunicationRetries.SuspendLayout()
+        Me.PanelInfiniteRetries.SuspendLayout()
+        CType(Me.NumericUpDownCommunicationRetries, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'CheckBoxFastDataAquire
@@ -84,7 +84,7 @@ Partial Class CommunicationControl
         Me.GroupBoxCommunicationInterval.Controls.Add(Me.LabelSeconds)
         Me.GroupBoxCommunicationInterval.Controls.Add(Me.LabelMinutes)
         Me.GroupBoxCommunicationInterval.Controls.Add(Me.NumericUpDownIntervalTimeInMinutes)
-        Me.GroupBoxCommunicationInterval.Controls.Add(Me.Panel2)
+        Me.GroupBoxCommunicationInterval.Controls.Add(Me.PanelFastDataAquire)
         Me.GroupBoxCommunicationInterval.Location = New System.Drawing.Point(3, 15)
         Me.GroupBoxCommunicationInterval.Name = "GroupBoxCommunicationInterval"
         Me.GroupBoxCommunicationInterval.Size = New System.Drawing.Size(246, 141)
@@ -92,14 +92,14 @@ Partial Class CommunicationControl
         Me.GroupBoxCommunicationInterval.TabStop = False
         Me.GroupBoxCommunicationInterval.Text = "Communication Interval"
         '
-        'Panel2
+        'PanelFastDataAquire
         '
-        Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.Controls.Add(Me.CheckBoxFastDataAquire)
-        Me.Panel2.Location = New System.Drawing.Point(6, 98)
-        Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(234, 36)
-        Me.Panel2.TabIndex = 6
+        Me.PanelFastDataAquire.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.PanelFastDataAquire.Controls.Add(Me.CheckBoxFastDataAquire)
+        Me.PanelFastDataAquire.Location = New System.Drawing.Point(6, 98)
+        Me.PanelFastDataAquire.Name = "PanelFastDataAquire"
+        Me.PanelFastDataAquire.Size = New System.Drawing.Size(234, 36)
+        Me.PanelFastDataAquire.TabIndex = 6
         '
         'NumericUpDownIntervalTimeInSeconds
         '
@@ -133,10 +133,10 @@ Partial Class CommunicationControl
         '
         Me.GroupBoxCommunicationInterrupt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.Panel3)
-        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.Panel1)
-        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.NumericUpDown1)
-        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.Label2)
+        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.PanelCommunicationRetries)
+        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.PanelInfiniteRetries)
+        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.NumericUpDownCommunicationRetries)
+        Me.GroupBoxCommunicationInterrupt.Controls.Add(Me.LabelRightSpacer)
         Me.GroupBoxCommunicationInterrupt.Location = New System.Drawing.Point(3, 165)
         Me.GroupBoxCommunicationInterrupt.Name = "GroupBoxCommunicationInterrupt"
         Me.GroupBoxCommunicationInterrupt.Size = New System.Drawing.Size(249, 114)
@@ -144,13 +144,13 @@ Partial Class CommunicationControl
         Me.GroupBoxCommunicationInterrupt.TabStop = False
         Me.GroupBoxCommunicationInterrupt.Text = "Communication error handling"
         '
-        'Panel3
+        'PanelCommunicationRetries
         '
-        Me.Panel3.Controls.Add(Me.LabelCommunicationRetries)
-        Me.Panel3.Location = New System.Drawing.Point(19, 27)
-        Me.Panel3.Name = "Panel3"
-        Me.Panel3.Size = New System.Drawing.Size(127, 34)
-        Me.Panel3.TabIndex = 9
+        Me.PanelCommunicationRetries.Controls.Add(Me.LabelCommunicationRetries)
+        Me.PanelCommunicationRetries.Location = New System.Drawing.Point(19, 27)
+        Me.PanelCommunicationRetries.Name = "PanelCommunicationRetries"
+        Me.PanelCommunicationRetries.Size = New System.Drawing.Size(127, 34)
+        Me.PanelCommunicationRetries.TabIndex = 9
         '
         'LabelCommunicationRetries
         '
@@ -162,13 +162,13 @@ Partial Class CommunicationControl
         Me.LabelCommunicationRetries.Text = "Com. retries"
         Me.LabelCommunicationRetries.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
-        'Panel1
+        'PanelInfiniteRetries
         '
-        Me.Panel1.Controls.Add(Me.CheckBoxInfiniteRetries)
-        Me.Panel1.Location = New System.Drawing.Point(6, 70)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(234, 38)
-        Me.Panel1.TabIndex = 8
+        Me.PanelInfiniteRetries.Controls.Add(Me.CheckBoxInfiniteRetries)
+        Me.PanelInfiniteRetries.Location = New System.Drawing.Point(6, 70)
+        Me.PanelInfiniteRetries.Name = "PanelInfiniteRetries"
+        Me.PanelInfiniteRetries.Size = New System.Drawing.Size(234, 38)
+        Me.PanelInfiniteRetries.TabIndex = 8
         '
         'CheckBoxInfiniteRetries
         '
@@ -182,22 +182,22 @@ Partial Class CommunicationControl
         Me.CheckBoxInfiniteRetries.Text = "Infinite retries"
         Me.CheckBoxInfiniteRetries.UseVisualStyleBackColor = True
         '
-        'NumericUpDown1
+        'NumericUpDownCommunicationRetries
         '
-        Me.NumericUpDown1.Location = New System.Drawing.Point(186, 36)
-        Me.NumericUpDown1.Maximum = New Decimal(New Integer() {150, 0, 0, 0})
-        Me.NumericUpDown1.Name = "NumericUpDown1"
-        Me.NumericUpDown1.Size = New System.Drawing.Size(54, 20)
-        Me.NumericUpDown1.TabIndex = 6
-        Me.NumericUpDown1.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.NumericUpDownCommunicationRetries.Location = New System.Drawing.Point(186, 36)
+        Me.NumericUpDownCommunicationRetries.Maximum = New Decimal(New Integer() {150, 0, 0, 0})
+        Me.NumericUpDownCommunicationRetries.Name = "NumericUpDownCommunicationRetries"
+        Me.NumericUpDownCommunicationRetries.Size = New System.Drawing.Size(54, 20)
+        Me.NumericUpDownCommunicationRetries.TabIndex = 6
+        Me.NumericUpDownCommunicationRetries.Value = New Decimal(New Integer() {5, 0, 0, 0})
         '
-        'Label2
+        'LabelRightSpacer
         '
-        Me.Label2.Dock = System.Windows.Forms.DockStyle.Right
-        Me.Label2.Location = New System.Drawing.Point(236, 16)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(10, 95)
-        Me.Label2.TabIndex = 2
+        Me.LabelRightSpacer.Dock = System.Windows.Forms.DockStyle.Right
+        Me.LabelRightSpacer.Location = New System.Drawing.Point(236, 16)
+        Me.LabelRightSpacer.Name = "LabelRightSpacer"
+        Me.LabelRightSpacer.Size = New System.Drawing.Size(10, 95)
+        Me.LabelRightSpacer.TabIndex = 2
         '
         'CommunicationControl
         '
@@ -213,14 +213,14 @@ Partial Class CommunicationControl
         CType(Me.NumericUpDownIntervalTimeInMinutes, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBoxCommunicationInterval.ResumeLayout(False)
         Me.GroupBoxCommunicationInterval.PerformLayout()
-        Me.Panel2.ResumeLayout(False)
-        Me.Panel2.PerformLayout()
+        Me.PanelFastDataAquire.ResumeLayout(False)
+        Me.PanelFastDataAquire.PerformLayout()
         CType(Me.NumericUpDownIntervalTimeInSeconds, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBoxCommunicationInterrupt.ResumeLayout(False)
-        Me.Panel3.ResumeLayout(False)
-        Me.Panel1.ResumeLayout(False)
-        Me.Panel1.PerformLayout()
-        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.PanelCommunicationRetries.ResumeLayout(False)
+        Me.PanelInfiniteRetries.ResumeLayout(False)
+        Me.PanelInfiniteRetries.PerformLayout()
+        CType(Me.NumericUpDownCommunicationRetries, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -234,12 +234,12 @@ Partial Class CommunicationControl
     Friend WithEvents PanelCommunicationControl As System.Windows.Forms.Panel
     Friend WithEvents GroupBoxCommunicationInterrupt As System.Windows.Forms.GroupBox
     Friend WithEvents CheckBoxInfiniteRetries As System.Windows.Forms.CheckBox
-    Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents Panel2 As System.Windows.Forms.Panel
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents LabelRightSpacer As System.Windows.Forms.Label
+    Friend WithEvents PanelFastDataAquire As System.Windows.Forms.Panel
+    Friend WithEvents PanelInfiniteRetries As System.Windows.Forms.Panel
     Friend WithEvents LabelCommunicationRetries As System.Windows.Forms.Label
-    Friend WithEvents NumericUpDown1 As System.Windows.Forms.NumericUpDown
-    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents NumericUpDownCommunicationRetries As System.Windows.Forms.NumericUpDown
+    Friend WithEvents PanelCommunicationRetries As System.Windows.Forms.Panel
 
 
 End Class

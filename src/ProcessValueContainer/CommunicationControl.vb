@@ -89,14 +89,14 @@ Public Class CommunicationControl
     End Sub
 
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
+    Private Sub NumericUpDownCommunicationRetries_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDownCommunicationRetries.ValueChanged
         ' The checkbox wins over the spinner, so a spinner change cannot end unlimited retries.
         If Me.CheckBoxInfiniteRetries.Checked Then
             'There will be no maximum value specified
             m_MainWindow.SetMaxCommunicationRetries(-1)
         Else
-            'Maximum value will be limited by the NumericUpDown1.Value
-            m_MainWindow.SetMaxCommunicationRetries(Me.NumericUpDown1.Value)
+            'Maximum value will be limited by the NumericUpDownCommunicationRetries.Value
+            m_MainWindow.SetMaxCommunicationRetries(Me.NumericUpDownCommunicationRetries.Value)
         End If
     End Sub
 
@@ -105,8 +105,8 @@ Public Class CommunicationControl
             'There will be no maximum value specified
             m_MainWindow.SetMaxCommunicationRetries(-1)
         Else
-            'Maximum value will be limited by the NumericUpDown1.Value
-            m_MainWindow.SetMaxCommunicationRetries(Me.NumericUpDown1.Value)
+            'Maximum value will be limited by the NumericUpDownCommunicationRetries.Value
+            m_MainWindow.SetMaxCommunicationRetries(Me.NumericUpDownCommunicationRetries.Value)
         End If
     End Sub
 
