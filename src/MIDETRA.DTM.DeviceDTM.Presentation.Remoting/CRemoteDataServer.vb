@@ -32,7 +32,7 @@ Public Class CRemoteDataServer
     ''' is returned when CreateRemote fails, so callers must check for it.
     ''' </summary>
     Private Function CreateServer(ByVal astrFunction As String) As CRemoteDataServer
-        Dim lServer As New CRemoteDataServer(CType(Me, CRemoteProxy))
+        Dim lServer As New CRemoteDataServer(Me)
         If lServer.CreateRemote(astrFunction) Then
             Return lServer
         End If
