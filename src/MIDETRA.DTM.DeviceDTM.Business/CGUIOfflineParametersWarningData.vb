@@ -20,7 +20,7 @@ Friend Class CGUIOfflineParametersWarningData
     ''' <summary>
     ''' ResetState returns the data state to this same zero value.
     ''' </summary>
-    Private m_currentDataState As OfflineDataStates = 0
+    Private m_currentDataState As OfflineDataStates = OfflineDataStates.DeviceDataNone
     Private m_isCommunicationSet As Boolean = False
     ''' <summary>
     ''' Only the CurrentConnectionState setter takes this lock; the other setters change their
@@ -61,7 +61,7 @@ Friend Class CGUIOfflineParametersWarningData
     ''' </summary>
     Private Sub ResetState()
         IsAreaDismissed = False
-        CurrentDataState = 0
+        CurrentDataState = OfflineDataStates.DeviceDataNone
     End Sub
 
 #End Region
